@@ -1446,7 +1446,7 @@ Module HandleArrays
             LastCH2AoutSrc = get_AOut_DP(locN)
             adjust_DP(MVConfig.txtCH3AoutDisp_1, "CH3 AoutDisplay_1", LastCH3AoutSrc)
             adjust_DP(MVConfig.txtCH3AoutDisp_2, "CH3 AoutDisplay_2", LastCH3AoutSrc)
-            locN = "Ch3"
+            locN = "CH3"
             LastCH3AoutSrc = get_AOut_DP(locN)
         End If
 

@@ -202,27 +202,35 @@ Partial Public Class MVConfig
                 MVPassword.Visible = True
             End If
         Next
-        If Not PWExists Then
-            frmActStat.action_status("Sending Auto Mode - Please wait", 12000)
-            dataIndex = get_data_array_index("ManualState")
-            ' The new state is stored in ActiveData2 before the send, because send_manual_data is
-            ' given only the entry name and not the value.
-            ActiveData2(dataIndex).StrValue = "0"
-            Do
-                rslt = MVStartup.send_manual_data(1, "ManualState")
-                If rslt = "Ok" Then
-                    Exit Do
-                End If
-                frmActStat.close_retry(rslt)
-                If ErrorAction = 1 Then
-                    Exit Sub
-                End If
-            Loop
-            ' The double parentheses pass dataIndex by value, so set_manual_control cannot change
-            ' the local variable.
-            set_manual_control((dataIndex))
-            frmActStat.action_status("Meter changed to Auto mode", 200)
-        End If
+        If Not PWExists Then force_auto()
+    End Sub
+
+    ''' <summary>
+    ''' Sends Auto mode. Also run by MVPassword once the password matches.
+    ''' </summary>
+    Public Sub force_auto()
+        Dim rslt As String
+        Dim dataIndex As Integer
+
+        frmActStat.action_status("Sending Auto Mode - Please wait", 12000)
+        dataIndex = get_data_array_index("ManualState")
+        ' The new state is stored in ActiveData2 before the send, because send_manual_data is
+        ' given only the entry name and not the value.
+        ActiveData2(dataIndex).StrValue = "0"
+        Do
+            rslt = MVStartup.send_manual_data(1, "ManualState")
+            If rslt = "Ok" Then
+                Exit Do
+            End If
+            frmActStat.close_retry(rslt)
+            If ErrorAction = 1 Then
+                Exit Sub
+            End If
+        Loop
+        ' The double parentheses pass dataIndex by value, so set_manual_control cannot change
+        ' the local variable.
+        set_manual_control((dataIndex))
+        frmActStat.action_status("Meter changed to Auto mode", 200)
     End Sub
 
     Private Sub butForceManual_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butForceManual.Click
@@ -255,39 +263,48 @@ Partial Public Class MVConfig
                 MVPassword.Visible = True
             End If
         Next
-        If Not PWExists Then
-            frmActStat.action_status("Sending Manual Mode - Please wait", 12000)
-            dataIndex = get_data_array_index("ManualState")
-            ' "1" selects manual mode and "0" selects auto mode, matching butForceAuto_Click.
-            ActiveData2(dataIndex).StrValue = "1"
-            Do
-                rslt = MVStartup.send_manual_data(1, "ManualState")
-                If rslt = "Ok" Then
-                    Exit Do
-                End If
-                frmActStat.close_retry(rslt)
-                If ErrorAction = 1 Then
-                    Exit Sub
-                End If
-            Loop
+        If Not PWExists Then force_manual()
+    End Sub
 
-            Do
-                ' This send happens only after ManualState has gone through. If the user cancels
-                ' here, the meter has already been told to go to manual mode, but
-                ' set_manual_control is not called.
-                rslt = MVStartup.send_manual_data(17, "Array M")
-                If rslt = "Ok" Then
-                    Exit Do
-                End If
-                frmActStat.close_retry(rslt)
-                If ErrorAction = 1 Then
-                    Exit Sub
-                End If
-            Loop
+    ''' <summary>
+    ''' Sends Manual mode and the relay and output states. Also run by MVPassword once the password
+    ''' matches.
+    ''' </summary>
+    Public Sub force_manual()
+        Dim rslt As String
+        Dim dataIndex As Integer
 
-            set_manual_control((dataIndex))
-            frmActStat.action_status("Meter changed to Manual mode", 200)
-        End If
+        frmActStat.action_status("Sending Manual Mode - Please wait", 12000)
+        dataIndex = get_data_array_index("ManualState")
+        ' "1" selects manual mode and "0" selects auto mode, matching butForceAuto_Click.
+        ActiveData2(dataIndex).StrValue = "1"
+        Do
+            rslt = MVStartup.send_manual_data(1, "ManualState")
+            If rslt = "Ok" Then
+                Exit Do
+            End If
+            frmActStat.close_retry(rslt)
+            If ErrorAction = 1 Then
+                Exit Sub
+            End If
+        Loop
+
+        Do
+            ' This send happens only after ManualState has gone through. If the user cancels
+            ' here, the meter has already been told to go to manual mode, but
+            ' set_manual_control is not called.
+            rslt = MVStartup.send_manual_data(17, "Array M")
+            If rslt = "Ok" Then
+                Exit Do
+            End If
+            frmActStat.close_retry(rslt)
+            If ErrorAction = 1 Then
+                Exit Sub
+            End If
+        Loop
+
+        set_manual_control((dataIndex))
+        frmActStat.action_status("Meter changed to Manual mode", 200)
     End Sub
 
     Private Sub MVConfig_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing

@@ -408,18 +408,25 @@ Partial Public Class MVConfig         '(Main Config form)
             End If
         Next j
 
-        If RetVal = 0 Then
-            Do
-                RV = MVStartup.send_meter_all()
-                If RV = "Ok" Then Exit Do
-                frmActStat.close_retry(RV)
-                If ErrorAction = 1 Then Exit Sub
-            Loop
+        If RetVal = 0 Then send_all_data()
 
-            frmActStat.action_status("Sending meter data  -  Complete", 100)
-            txtConfigStatus.Text = "Send Complete"
-        End If
+    End Sub
 
+    ''' <summary>
+    ''' Sends the whole configuration. Also run by MVPassword once the password matches.
+    ''' </summary>
+    Public Sub send_all_data()
+        Dim RV As String
+
+        Do
+            RV = MVStartup.send_meter_all()
+            If RV = "Ok" Then Exit Do
+            frmActStat.close_retry(RV)
+            If ErrorAction = 1 Then Exit Sub
+        Loop
+
+        frmActStat.action_status("Sending meter data  -  Complete", 100)
+        txtConfigStatus.Text = "Send Complete"
     End Sub
 
 #End Region

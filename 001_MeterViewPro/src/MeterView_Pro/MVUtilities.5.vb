@@ -152,6 +152,9 @@ Partial Module MVUtilities
         RW_READONLY = 0
         RW_WRITEONLY = 1
         RW_READWRITE = 2
+        RO = RW_READONLY
+        WO = RW_WRITEONLY
+        RW = RW_READWRITE
 
     End Enum
 
@@ -168,6 +171,14 @@ Partial Module MVUtilities
         DT_STRING = 8   'string
         DT_CHAR = 9   'char
         DT_NONE = 10       'kg, etc
+        UINT16 = DT_UINT
+        SINT16 = DT_INT
+        FLT32 = DT_FLOAT
+        UINT32 = DT_UINT
+        FLT64 = DT_STRING
+        HEX16 = DT_CHAR
+        UINT8 = DT_LONG
+        ASCII8 = DT_NONE
     End Enum
 
     'Register mapping Write or Read () etc
@@ -196,6 +207,10 @@ Partial Module MVUtilities
         CUST_FILE = 5
     End Enum
 
+
+    Public Enum CMD_COMMON
+        WRITE_WORD = 1
+    End Enum
 
     Public Enum ERROR_ACTION
         EA_NONE = 0

@@ -1,11 +1,15 @@
 Namespace MeterView_Pro
 Partial Module MVUtilities
     Public Const MAX_PV_CHANNELS = 16
+    Public Const MAXPVCHAN = MAX_PV_CHANNELS, MaxPV = MAX_PV_CHANNELS
+    Public Const MAXMATHCHAN = 4
+    Public Const MAX_SCALECNT = 32
     Public Const MON_DEBUG = 0
     Public Const WRITE_CUST_DEFS = 0
     Public Const MVP_VERSION = "Version 1.00"
     'Constants defining relay control objects
     Public Const DEF_RELAY_COUNT = 136
+    Public Const CPUIO_DEFAULT = DEF_RELAY_COUNT
     Public Const MAX_RELAYS = 8
     Public Const MAX_DIGIO = 8
     ' Constants defining meter options
