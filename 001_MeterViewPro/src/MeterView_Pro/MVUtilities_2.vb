@@ -7,17 +7,29 @@ Namespace MeterView_Pro
 Module MVUtilities_2
 
     ''' <summary>
-    ''' Selects an entry so SelectedIndexChanged fires. An index outside the list, or a control that
-    ''' is not a combo box, leaves the selection as it is.
+    ''' Shows a stored value in a combo box. SelectedIndexChanged fires with NoControlFix set, so
+    ''' handlers that write back to the data skip it (build_monitor_setup would otherwise rebuild
+    ''' itself from its own handler before the row's tag and units are filled). An index outside
+    ''' the list, or a control that is not a combo box, leaves the selection as it is.
     ''' </summary>
     Public Sub set_cbo_index(ByVal cbo As Object, ByVal index As Integer)
+        Dim oldFlag As Boolean = NoControlFix
+
         If TypeOf cbo Is ComboBox AndAlso index >= 0 AndAlso index < cbo.Items.Count Then
+            NoControlFix = True
             cbo.SelectedIndex = index
+            NoControlFix = oldFlag
         End If
     End Sub
 
     Public Sub set_cboM_index(ByVal cbo As ToolStripComboBox, ByVal index As Integer)
-        If index >= 0 AndAlso index < cbo.Items.Count Then cbo.SelectedIndex = index
+        Dim oldFlag As Boolean = NoControlFix
+
+        If index >= 0 AndAlso index < cbo.Items.Count Then
+            NoControlFix = True
+            cbo.SelectedIndex = index
+            NoControlFix = oldFlag
+        End If
     End Sub
 
     ''' <summary>
@@ -155,7 +167,7 @@ Module MVUtilities_2
             Case DP_PLACES.DPP_RELAY
                 Return get_relay_DP(dataIndex)
             Case DP_PLACES.DPP_AOUT_DISP
-                Return get_AOut_DP(Left(ActiveData2(dataIndex).Name, InStr(ActiveData2(dataIndex).Name, "Aout") - 1))
+                Return get_AOut_DP(Trim(Left(ActiveData2(dataIndex).Name, InStr(ActiveData2(dataIndex).Name, "Aout") - 1)))
             Case DP_PLACES.DPP_AOUT_OUTPUT
                 ' Outputs are held in thousandths of a milliamp.
                 Return 3
