@@ -22,4 +22,14 @@ Public Module AppForms
             Return My.MyProject.Forms.MVPassword
         End Get
     End Property
+    Public ReadOnly Property SerialSupport As SerialSupport
+        Get
+            Return My.MyProject.Forms.SerialSupport
+        End Get
+    End Property
+    Public ReadOnly Property MVMonitor As MVMonitor
+        Get
+            Return My.MyProject.Forms.MVMonitor
+        End Get
+    End Property
 End Module

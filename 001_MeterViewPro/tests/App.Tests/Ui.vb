@@ -46,11 +46,48 @@ Public NotInheritable Class Ui
         AddHandler clicker.Tick, Sub()
                                      If button().Visible AndAlso button().FindForm().Visible Then
                                          clicker.Stop()
-                                         button().PerformClick()
+                                         click(button())
                                      End If
                                  End Sub
         clicker.Start()
     End Sub
+
+    ''' <summary>
+    ''' Start-up, then Configure with no meter: the chosen type's default file, panels built.
+    ''' </summary>
+    Public Shared Sub configure_offline(ByVal typeIndex As Integer)
+        IO.File.Delete(StartupFile("SVStartup.bin"))
+        AppInit()
+        set_cbo_index(MVStartup.cboMeterType, typeIndex)
+        ComPortReady = False
+        click(MVStartup.cmdConfig)
+        frmActStat.action_stat_close()
+    End Sub
+
+    ''' <summary>
+    ''' Raises a button's Click as a user's click does, also on a form that is not on screen
+    ''' (PerformClick does nothing there).
+    ''' </summary>
+    Public Shared Sub click(ByVal target As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, New Object() {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Pumps messages until the condition holds or the time runs out.
+    ''' </summary>
+    Public Shared Function wait_for(ByVal condition As Func(Of Boolean), ByVal milliseconds As Integer) As Boolean
+        Dim deadline = Date.Now.AddMilliseconds(milliseconds)
+        Do Until condition()
+            If Date.Now > deadline Then Return False
+            Application.DoEvents()
+            Thread.Sleep(5)
+        Loop
+        Return True
+    End Function
+
+    Public Shared Function data_index(ByVal name As String) As Integer
+        Return get_data_array_index(name)
+    End Function
 
     ''' <summary>
     ''' Where the program looks for its files.
