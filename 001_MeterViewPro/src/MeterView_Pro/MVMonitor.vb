@@ -544,7 +544,9 @@ Partial Public Class MVMonitor
                         LogStr = "Name: " & LogStr & "    Created " & Now()
                         LogStream.WriteLine(LogStr)
                         LogStream.WriteLine("")
-                        LogStr = String.Concat("Meter ID:    ", SerialSupport.cboMeterID.SelectedIndex + 1, _
+                        ' All four parts are text, so the call takes Concat(String x4); with a number
+                        ' among them it takes the variable-argument form, which Mono does not run.
+                        LogStr = String.Concat("Meter ID:    ", CStr(SerialSupport.cboMeterID.SelectedIndex + 1), _
                                 ", Serial Port:   ", SerialSupport.cboComPort.Text)
                         If LogSyncwithPoll Then
                             LogStr = LogStr & ", Logging Rate: In sync with Master"

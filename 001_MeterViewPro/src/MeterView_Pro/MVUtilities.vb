@@ -244,8 +244,9 @@ Partial Module MVUtilities
         wrkStr = ""
         RetnValue = get_info_entry("Logo", wrkStr)
         ' The logo path is relative to the startup folder, while the icon name is stored exactly
-        ' as read.
-        LogoFileName = "\PrivateLabel\" & wrkStr
+        ' as read. The picture box hands the path to the image decoder as it is, so it takes the
+        ' system's separator.
+        LogoFileName = IO.Path.DirectorySeparatorChar & "PrivateLabel" & IO.Path.DirectorySeparatorChar & wrkStr
 
         wrkStr = ""
         RetnValue = get_info_entry("Icon", wrkStr)

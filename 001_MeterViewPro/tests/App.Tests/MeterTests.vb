@@ -1,0 +1,158 @@
+''' <summary>
+''' The jobs that talk to the meter, against the stand-in meter.
+''' </summary>
+Public Class MeterTests
+    Implements IClassFixture(Of StandInMeter)
+
+    Private ReadOnly meter As StandInMeter
+
+    Public Sub New(ByVal meter As StandInMeter)
+        Me.meter = meter
+    End Sub
+
+    ''' <summary>
+    ''' Opens the port named in the start-up state, closing it first, as the Connection dialog does.
+    ''' </summary>
+    Private Shared Sub reopen_port()
+        If SerialSupport.MeterPort.IsOpen Then SerialSupport.MeterPort.Close()
+        SerialSupport.open_port()
+    End Sub
+
+    ''' <summary>
+    ''' Configure with the meter connected, as the start-up form's button does.
+    ''' </summary>
+    Private Shared Sub configure_online()
+        set_cbo_index(MVStartup.cboMeterType, 0)
+        MVStartupState.SerPort = StandInMeter.Port
+        MVStartupState.MeterAddr = 246
+        reopen_port()
+        Assert.True(ComPortReady)
+        Ui.click(MVStartup.cmdConfig)
+        Assert.True(MeterConnected)
+    End Sub
+
+    <Fact>
+    Public Sub Meter_type_is_identified()
+        Ui.Run(Sub()
+                   configure_online()
+                   Assert.Equal(MVStartup.CHK_MTYPE.METER_OK, MVStartup.verify_meter_type())
+                   Assert.Equal("6080", ActiveData2(Ui.data_index("IntMeterType")).StrValue)
+                   Assert.Equal("SFTPD6", MVConfig.txtSfwrID.Text)
+                   set_cbo_index(MVStartup.cboMeterType, 1)
+                   Assert.Equal(MVStartup.CHK_MTYPE.WRONG_TYPE, MVStartup.verify_meter_type())
+                   set_cbo_index(MVStartup.cboMeterType, 0)
+                   MVConfig.Visible = False
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Sent_value_is_read_back()
+        Ui.Run(Sub()
+                   configure_online()
+                   Dim filter = Ui.data_index("FilterValue")
+                   ActiveData2(filter).StrValue = "42"
+                   Ui.click(MVConfig.butSendMeterData)
+                   Assert.Equal("Send Complete", MVConfig.txtConfigStatus.Text)
+                   ActiveData2(filter).StrValue = "7"
+                   Ui.click(MVConfig.butGetMeterData)
+                   Assert.Equal("Data loaded from meter", MVConfig.txtConfigStatus.Text)
+                   Assert.Equal("42", ActiveData2(filter).StrValue)
+                   MVConfig.Visible = False
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Password_on_the_meter_stops_Send_Meter_Data()
+        Ui.Run(Sub()
+                   configure_online()
+                   Dim filter = Ui.data_index("FilterValue")
+                   Dim password = Ui.data_index("PassWord1")
+                   ActiveData2(password).StrValue = "1234"
+                   Assert.Equal("Ok", MVStartup.send_block_data(1, "PassWord1"))
+                   Try
+                       ActiveData2(filter).StrValue = "99"
+                       Ui.click(MVConfig.butSendMeterData)
+                       Assert.True(MVPassword.Visible)
+                       Ui.click(MVConfig.butGetMeterData)
+                       Assert.NotEqual("99", ActiveData2(filter).StrValue)
+                       ' With the password the send goes through.
+                       ActiveData2(filter).StrValue = "99"
+                       MVPassword.txtPassword.Text = "1234"
+                       Ui.click(MVPassword.butOK)
+                       Ui.click(MVConfig.butGetMeterData)
+                       Assert.Equal("99", ActiveData2(filter).StrValue)
+                   Finally
+                       ActiveData2(password).StrValue = "0"
+                       MVStartup.send_block_data(1, "PassWord1")
+                       MVPassword.Visible = False
+                       MVConfig.Visible = False
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Monitor_poll_shows_values_break_disable_and_relays_and_logs_them()
+        Ui.Run(Sub()
+                   set_cbo_index(MVStartup.cboMeterType, 0)
+                   MVStartupState.SerPort = StandInMeter.Port
+                   MVStartupState.MeterAddr = 246
+                   reopen_port()
+                   MVStartupState.LastLogFile = "USE_DEFAULT"
+                   Dim logFile = Ui.StartupFile("Data Log/MeterView Pro Log " & Format(Now.Date, "MMddyy") & ".csv")
+                   IO.File.Delete(logFile)
+                   Ui.click(MVStartup.cmdMonitor)
+                   Assert.True(MVMonitor.Visible)
+                   Assert.True(Ui.wait_for(Function() IsNumeric(BuildPanels.txtDisplayData(0).Text), 20000))
+                   ' The stand-in holds PV 15 in break and PV 16 disabled; relay 8 follows PV 8
+                   ' (70 to 90), relay 1 follows PV 1 (10 at most 30).
+                   Assert.Equal("Break", BuildPanels.txtDisplayData(14).Text)
+                   Assert.Equal("Disable", BuildPanels.txtDisplayData(15).Text)
+                   Assert.Equal(Color.Red, BuildPanels.panRelayStatus(7).BackColor)
+                   Assert.Equal(Color.MediumSeaGreen, BuildPanels.panRelayStatus(0).BackColor)
+                   ' Data log, one row a second.
+                   MVMonitor.cboMMLogInterval.SelectedIndex = 0
+                   MVMonitor.cboMMLogUnits.SelectedIndex = 0
+                   MVMonitor.butMMLogStart.PerformClick()
+                   Assert.True(Ui.wait_for(Function() IO.File.Exists(logFile) AndAlso If(IO.File.ReadAllLines(logFile).LastOrDefault(), "").StartsWith(Format(Now.Date, "MM")), 20000))
+                   MVMonitor.butMMLogPause.PerformClick()
+                   Assert.Equal("Idle", MVMonitor.lblLogStatus.Text)
+                   MVMonitor.Visible = False
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Meter_that_does_not_answer_ends_in_the_timeout_path()
+        Ui.Run(Sub()
+                   set_cbo_index(MVStartup.cboMeterType, 0)
+                   MVStartupState.MeterAddr = 17
+                   reopen_port()
+                   Try
+                       Assert.Equal(MVStartup.CHK_MTYPE.NOT_CONNECTED, MVStartup.verify_meter_type())
+                       Assert.Equal(CInt(SerialSupport.COMM_ERROR.TIMEOUT), SerialSupport.CommError)
+                   Finally
+                       MVStartupState.MeterAddr = 246
+                       reopen_port()
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Reply_with_a_bad_CRC_is_refused()
+        meter.start_meter("/dev/ttyUSB_COM_NOISE", "--noise on")
+        Ui.Run(Sub()
+                   set_cbo_index(MVStartup.cboMeterType, 0)
+                   MVStartupState.SerPort = "/dev/ttyUSB_COM_NOISE"
+                   reopen_port()
+                   Try
+                       ' The spoiled reply is dropped; the exchange ends in the receive timeout
+                       ' before a resend is due.
+                       Assert.NotEqual(MVStartup.CHK_MTYPE.METER_OK, MVStartup.verify_meter_type())
+                       Assert.NotEqual(0, SerialSupport.CommError)
+                   Finally
+                       MVStartupState.SerPort = StandInMeter.Port
+                       reopen_port()
+                   End Try
+               End Sub)
+    End Sub
+
+End Class
