@@ -1338,7 +1338,7 @@ Module fixUtil
         currentDP = get_DP_value(dataIndex)
         maxIndex = MVUtilities.get_data_frame_from_array_index(dataIndex)
 
-        dpDelta = currentDP - lastDPValue
+        dpDelta = CInt(currentDP) - lastDPValue
 
         If (dpDelta <> 0) Then
             If dpDelta < 0 Then

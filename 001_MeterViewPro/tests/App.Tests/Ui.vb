@@ -73,6 +73,23 @@ Public NotInheritable Class Ui
     End Sub
 
     ''' <summary>
+    ''' Answers the next showing of a file dialog with a file name and its OK button.
+    ''' </summary>
+    Public Shared Sub answer_file_dialog(ByVal dialog As FileDialog, ByVal fileName As String)
+        Dim field = Function(name As String) GetType(FileDialog).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog)
+        Dim answer As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler answer.Tick, Sub()
+                                    Dim form As Form = field("form")
+                                    If form IsNot Nothing AndAlso form.Visible Then
+                                        answer.Stop()
+                                        DirectCast(field("fileNameComboBox"), ComboBox).Text = fileName
+                                        DirectCast(field("openSaveButton"), Button).PerformClick()
+                                    End If
+                                End Sub
+        answer.Start()
+    End Sub
+
+    ''' <summary>
     ''' Pumps messages until the condition holds or the time runs out.
     ''' </summary>
     Public Shared Function wait_for(ByVal condition As Func(Of Boolean), ByVal milliseconds As Integer) As Boolean
