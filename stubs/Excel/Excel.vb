@@ -123,7 +123,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         Public Sub Merge(Optional ByVal Across As Object = Nothing)
-            sheet.MergedRanges.Add(address)
+            If Not sheet.MergedRanges.Contains(address) Then sheet.MergedRanges.Add(address)
         End Sub
     End Class
 
