@@ -121,6 +121,52 @@ Public Class MeterTests
     End Sub
 
     <Fact>
+    Public Sub Check_Connection_finds_the_meter_at_its_address_only()
+        Ui.Run(Sub()
+                   ' Meter ID (132) is in the serial group, which the PD6080's mask leaves out, so
+                   ' only with another type chosen does Check Connection ask the meter.
+                   set_cbo_index(MVStartup.cboMeterType, 1)
+                   SerialSupport.init_serial()
+                   SerialSupport.cboComPort.Text = StandInMeter.Port
+                   set_cbo_index(SerialSupport.cboMeterID, 245)
+                   Ui.click(SerialSupport.butReadMeterSerialSettings)
+                   Assert.Equal("Connected", SerialSupport.lblConnectStatus.Text)
+                   Assert.True(SerialSupport.butOK.Enabled)
+                   set_cbo_index(SerialSupport.cboMeterID, 16)
+                   Ui.click(SerialSupport.butReadMeterSerialSettings)
+                   Assert.Equal("No Connection", SerialSupport.lblConnectStatus.Text)
+                   set_cbo_index(SerialSupport.cboMeterID, 245)
+                   Ui.click(SerialSupport.butReadMeterSerialSettings)
+                   set_cbo_index(MVStartup.cboMeterType, 0)
+                   frmActStat.action_stat_close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Force_manual_then_auto_and_factory_reset()
+        Ui.Run(Sub()
+                   configure_online()
+                   Dim manual = Ui.data_index("ManualState")
+                   Ui.click(MVConfig.butForceManual)
+                   ActiveData2(manual).StrValue = "5"
+                   Assert.Equal("Ok", MVStartup.get_block_data(1, "ManualState"))
+                   Assert.Equal("1", ActiveData2(manual).StrValue)
+                   Ui.click(MVConfig.butForceAuto)
+                   Assert.Equal("Ok", MVStartup.get_block_data(1, "ManualState"))
+                   Assert.Equal("0", ActiveData2(manual).StrValue)
+                   ' A changed value is lost when the meter goes back to its factory settings.
+                   Dim filter = Ui.data_index("FilterValue")
+                   ActiveData2(filter).StrValue = "55"
+                   Ui.click(MVConfig.butSendMeterData)
+                   Ui.click_when_shown(Function() frmActStat.butYes)
+                   Ui.click(MVConfig.butSetFactDefs)
+                   Assert.Equal("Data loaded from meter", MVConfig.txtConfigStatus.Text)
+                   Assert.Equal("0", ActiveData2(filter).StrValue)
+                   MVConfig.Visible = False
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Meter_that_does_not_answer_ends_in_the_timeout_path()
         Ui.Run(Sub()
                    set_cbo_index(MVStartup.cboMeterType, 0)
