@@ -32,4 +32,9 @@ Public Module AppForms
             Return My.MyProject.Forms.MVMonitor
         End Get
     End Property
+    Public ReadOnly Property MVCustomMon As MVCustomMon
+        Get
+            Return My.MyProject.Forms.MVCustomMon
+        End Get
+    End Property
 End Module

@@ -35,7 +35,13 @@ Public Class MeterTests
     Public Sub Meter_type_is_identified()
         Ui.Run(Sub()
                    configure_online()
+                   ' With CommLog:On the exchange is logged.
+                   Dim commLog = Ui.StartupFile("DbgCommLog " & Format(Now.Date, "MMddyy") & ".txt")
+                   IO.File.Delete(commLog)
+                   CommLogFlag = True
                    Assert.Equal(MVStartup.CHK_MTYPE.METER_OK, MVStartup.verify_meter_type())
+                   CommLogFlag = False
+                   Assert.Contains(IO.File.ReadAllLines(commLog), Function(line) line.Contains("Xmit  ") And line.Contains("-- F6 3 0 5C 0 3 "))
                    Assert.Equal("6080", ActiveData2(Ui.data_index("IntMeterType")).StrValue)
                    Assert.Equal("SFTPD6", MVConfig.txtSfwrID.Text)
                    set_cbo_index(MVStartup.cboMeterType, 1)
