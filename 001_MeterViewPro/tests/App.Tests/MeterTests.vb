@@ -122,7 +122,14 @@ Public Class MeterTests
                    Assert.True(Ui.wait_for(Function() IO.File.Exists(logFile) AndAlso If(IO.File.ReadAllLines(logFile).LastOrDefault(), "").StartsWith(Format(Now.Date, "MM")), 20000))
                    MVMonitor.butMMLogPause.PerformClick()
                    Assert.Equal("Idle", MVMonitor.lblLogStatus.Text)
-                   MVMonitor.Visible = False
+                   ' Stop Scan: the next tick shows "Stop" and asks nothing; then to Configure.
+                   MVMonitor.StopScanToolStripMenuItem.PerformClick()
+                   Assert.True(Ui.wait_for(Function() MVMonitor.lblScanTime.Text = "Stop", 20000))
+                   MVMonitor.StartScanToolStripMenuItem.PerformClick()
+                   MVMonitor.ToolStripMenuItem3.PerformClick()
+                   Assert.True(Ui.wait_for(Function() MVConfig.Visible, 20000))
+                   Assert.False(MVMonitor.Visible)
+                   MVConfig.Visible = False
                End Sub)
     End Sub
 
@@ -143,6 +150,20 @@ Public Class MeterTests
                    Assert.Equal("No Connection", SerialSupport.lblConnectStatus.Text)
                    set_cbo_index(SerialSupport.cboMeterID, 245)
                    Ui.click(SerialSupport.butReadMeterSerialSettings)
+                   ' Write to Meter sends the serial settings and Init Comm, saves them and reopens
+                   ' the port; Use as Default saves them.
+                   IO.File.Delete(Ui.StartupFile("SVStartup.bin"))
+                   Ui.click(SerialSupport.butOK)
+                   Assert.True(ComPortReady)
+                   Dim saved As MVSTART_UP
+                   FileOpen(9, Ui.StartupFile("SVStartup.bin"), OpenMode.Binary)
+                   FileGet(9, saved)
+                   FileClose(9)
+                   Assert.Equal(StandInMeter.Port, saved.SerPort)
+                   Assert.Equal(CByte(246), saved.MeterAddr)
+                   IO.File.Delete(Ui.StartupFile("SVStartup.bin"))
+                   Ui.click(SerialSupport.Button1)
+                   Assert.True(IO.File.Exists(Ui.StartupFile("SVStartup.bin")))
                    set_cbo_index(MVStartup.cboMeterType, 0)
                    frmActStat.action_stat_close()
                End Sub)
