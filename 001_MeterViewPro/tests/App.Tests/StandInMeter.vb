@@ -29,8 +29,9 @@ Public Class StandInMeter
         Dim info As New ProcessStartInfo("mono", """" & Ui.StartupFile("MeterSim.exe") & """ --port " & portName & " --model 6080 " & options) With {
             .UseShellExecute = False, .RedirectStandardOutput = True}
         Dim meter = Process.Start(info)
-        meter.StandardOutput.ReadLine()
         meters.Add(meter)
+        ' It says "meter ... on <port>" once its line is up.
+        If Not If(meter.StandardOutput.ReadLine(), "").StartsWith("meter") Then Throw New InvalidOperationException("The stand-in meter did not start on " & portName)
     End Sub
 
     Public Shared Sub invoke(ByVal target As Object, ByVal handler As String, ByVal e As EventArgs)
