@@ -15,7 +15,7 @@ Module MVUtilities_2
     Public Sub set_cbo_index(ByVal cbo As Object, ByVal index As Integer)
         Dim oldFlag As Boolean = NoControlFix
 
-        If TypeOf cbo Is ComboBox AndAlso index >= 0 AndAlso index < cbo.Items.Count Then
+        If (TypeOf cbo Is ComboBox OrElse TypeOf cbo Is ToolStripComboBox) AndAlso index >= 0 AndAlso index < cbo.Items.Count Then
             NoControlFix = True
             cbo.SelectedIndex = index
             NoControlFix = oldFlag
@@ -23,13 +23,7 @@ Module MVUtilities_2
     End Sub
 
     Public Sub set_cboM_index(ByVal cbo As ToolStripComboBox, ByVal index As Integer)
-        Dim oldFlag As Boolean = NoControlFix
-
-        If index >= 0 AndAlso index < cbo.Items.Count Then
-            NoControlFix = True
-            cbo.SelectedIndex = index
-            NoControlFix = oldFlag
-        End If
+        set_cbo_index(cbo, index)
     End Sub
 
     ''' <summary>
@@ -87,15 +81,19 @@ Module MVUtilities_2
     End Function
 
     ''' <summary>
-    ''' Display decimal places of channel chan: 0 to 15 a PV, 16 to 19 a Math channel. A relay on
-    ''' "Multi PV" (20) follows PV 1.
+    ''' The data entry of a channel in a per-channel list: 0 to 15 a PV, 16 to 19 a Math channel. A
+    ''' relay on "Multi PV" (20) follows PV 1.
+    ''' </summary>
+    Private Function chan_entry(ByVal chan As Integer, ByVal pvName As String, ByVal mathName As String) As Integer
+        If chan >= 16 And chan <= 19 Then Return get_data_array_index(mathName) + chan - 16
+        Return get_data_array_index(pvName) + If(chan > 19, 0, chan)
+    End Function
+
+    ''' <summary>
+    ''' Display (or float) decimal places of a channel.
     ''' </summary>
     Private Function chan_DP(ByVal chan As Integer, Optional ByVal useFloat As Boolean = False) As Byte
-        If chan < 16 Or chan > 19 Then
-            If chan > 19 Then chan = 0
-            Return CByte(ActiveData2(get_data_array_index(If(useFloat, "PV FloatDP", "PV DispDP")) + chan).StrValue)
-        End If
-        Return CByte(ActiveData2(get_data_array_index(If(useFloat, "Math FloatDP", "Math DispDP")) + chan - 16).StrValue)
+        Return CByte(ActiveData2(chan_entry(chan, If(useFloat, "PV FloatDP", "PV DispDP"), If(useFloat, "Math FloatDP", "Math DispDP"))).StrValue)
     End Function
 
     ''' <summary>
@@ -282,10 +280,7 @@ Module MVUtilities_2
     End Sub
 
     Private Function chan_format(ByVal chan As Integer) As Byte
-        If chan < 16 Or chan > 19 Then
-            Return CByte(ActiveData2(get_data_array_index("PV Display Format") + If(chan > 19, 0, chan)).StrValue)
-        End If
-        Return CByte(ActiveData2(get_data_array_index("Math Display Format") + chan - 16).StrValue)
+        Return CByte(ActiveData2(chan_entry(chan, "PV Display Format", "Math Display Format")).StrValue)
     End Function
 
     ''' <summary>
