@@ -63,14 +63,14 @@ Public Class ExcelAndShortcutTests
     <Fact>
     Public Sub Start_writes_the_shortcut_only_when_the_icon_changes()
         Ui.Run(Sub()
-                   Dim shortcut = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "MeterView Pro.lnk")
+                   Dim shortcut = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "Panel Meter Config.lnk")
                    IO.File.Delete(shortcut)
                    IO.File.Delete(Ui.StartupFile("SVStartup.bin"))
                    ' With the status window up the start-up does not stop at "Missing COM Port".
                    frmActStat.action_status("Starting", 0)
                    StandInMeter.invoke(MVStartup, "MVStartup_Load", EventArgs.Empty)
-                   Assert.Contains("IconLocation=" & Application.StartupPath & "\PrivateLabel\MeterViewPro.ico", IO.File.ReadAllLines(shortcut))
-                   Assert.Equal("MeterViewPro.ico", MVStartupState.LastIconName)
+                   Assert.Contains("IconLocation=" & Application.StartupPath & "\PrivateLabel\PanelMeter.ico", IO.File.ReadAllLines(shortcut))
+                   Assert.Equal("PanelMeter.ico", MVStartupState.LastIconName)
                    IO.File.Delete(shortcut)
                    StandInMeter.invoke(MVStartup, "MVStartup_FormClosing", Nothing)
                    frmActStat.action_status("Starting", 0)

@@ -104,7 +104,7 @@ Public Class MeterTests
                    MVStartupState.MeterAddr = 246
                    reopen_port()
                    MVStartupState.LastLogFile = "USE_DEFAULT"
-                   Dim logFile = Ui.StartupFile("Data Log/MeterView Pro Log " & Format(Now.Date, "MMddyy") & ".csv")
+                   Dim logFile = Ui.StartupFile("Data Log/Panel Meter Config Log " & Format(Now.Date, "MMddyy") & ".csv")
                    IO.File.Delete(logFile)
                    Ui.click(MVStartup.cmdMonitor)
                    Assert.True(MVMonitor.Visible)

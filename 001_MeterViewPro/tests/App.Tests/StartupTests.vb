@@ -16,7 +16,7 @@ Public Class StartupTests
                    Assert.Equal(5, MVStartupState.BaudRate)
                    Assert.Equal(3, MVStartupState.Parity)
                    Assert.Equal("", MVStartupState.SerPort)
-                   Assert.Equal("MeterView Pro", MVPAppName)
+                   Assert.Equal("Panel Meter Config", MVPAppName)
                End Sub)
     End Sub
 
