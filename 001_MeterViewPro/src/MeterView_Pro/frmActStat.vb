@@ -58,11 +58,14 @@ Public Class frmActStat
 
     Private Function ask(ByVal locMessage As String, ByVal yesText As String, ByVal noText As String, ByVal yesResult As DialogResult) As DialogResult
         action_stat_close()
-        lblStatus.Text = locMessage
-        show_buttons(False, yesText, noText)
-        butYes.DialogResult = yesResult
-        butNo.DialogResult = DialogResult.No
-        Return ShowDialog()
+        ' Asked in a window of its own: under Mono a form shown, hidden and then shown modal stays disabled.
+        Using question As New frmActStat
+            question.lblStatus.Text = locMessage
+            question.show_buttons(False, yesText, noText)
+            question.butYes.DialogResult = yesResult
+            question.butNo.DialogResult = DialogResult.No
+            Return question.ShowDialog()
+        End Using
     End Function
 
     Private Sub show_buttons(ByVal okOnly As Boolean, ByVal yesText As String, ByVal noText As String)

@@ -20,18 +20,6 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub Close_retry_choice_reaches_ErrorAction()
-        Ui.Run(Sub()
-                   Ui.click_when_shown(Function() frmActStat.butYes)
-                   frmActStat.close_retry("Read error near - X")
-                   Assert.Equal(CByte(ERROR_ACTION.EA_RETRY), ErrorAction)
-                   Ui.click_when_shown(Function() frmActStat.butNo)
-                   frmActStat.close_retry("Read error near - X")
-                   Assert.Equal(CByte(ERROR_ACTION.EA_CLOSE), ErrorAction)
-               End Sub)
-    End Sub
-
-    <Fact>
     Public Sub Password_must_match_before_the_pending_action_runs()
         Ui.Run(Sub()
                    Ui.configure_offline(0)
@@ -47,7 +35,7 @@ Public Class FormTests
                    ' The right one runs Force Auto, which sets the state and tries to send it; with
                    ' no meter the send fails and is given up.
                    MVPassword.txtPassword.Text = "1234"
-                   Ui.click_when_shown(Function() frmActStat.butNo)
+                   Ui.click_when_shown(Function() Ui.question()?.butNo)
                    Ui.click(MVPassword.butOK)
                    Assert.False(MVPassword.Visible)
                    Assert.Equal("0", ActiveData2(manual).StrValue)

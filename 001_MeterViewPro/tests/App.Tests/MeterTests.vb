@@ -170,7 +170,7 @@ Public Class MeterTests
     End Sub
 
     <Fact>
-    Public Sub Force_manual_then_auto_and_factory_reset()
+    Public Sub Force_manual_then_auto()
         Ui.Run(Sub()
                    configure_online()
                    Dim manual = Ui.data_index("ManualState")
@@ -181,14 +181,50 @@ Public Class MeterTests
                    Ui.click(MVConfig.butForceAuto)
                    Assert.Equal("Ok", MVStartup.get_block_data(1, "ManualState"))
                    Assert.Equal("0", ActiveData2(manual).StrValue)
-                   ' A changed value is lost when the meter goes back to its factory settings.
+                   MVConfig.Visible = False
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Factory_reset_asks_first_then_reloads_the_meter_defaults()
+        Ui.Run(Sub()
+                   configure_online()
+                   ' The send shows the status window; the question hides it.
                    Dim filter = Ui.data_index("FilterValue")
                    ActiveData2(filter).StrValue = "55"
                    Ui.click(MVConfig.butSendMeterData)
-                   Ui.click_when_shown(Function() frmActStat.butYes)
+                   Ui.wait_for(Function() False, 300)
+                   Ui.click_when_shown(Function() Ui.question()?.butNo)
+                   Ui.click(MVConfig.butSetFactDefs)
+                   Assert.Equal("Send Complete", MVConfig.txtConfigStatus.Text)
+                   Ui.click_when_shown(Function() Ui.question()?.butYes)
                    Ui.click(MVConfig.butSetFactDefs)
                    Assert.Equal("Data loaded from meter", MVConfig.txtConfigStatus.Text)
                    Assert.Equal("0", ActiveData2(filter).StrValue)
+                   MVConfig.Visible = False
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Failed_exchange_asks_Retry_or_Close()
+        Ui.Run(Sub()
+                   configure_online()
+                   ' No answer at address 17: Retry, once the meter is back at 246, sends it all.
+                   CurrentMeterAddr = 17
+                   Ui.click_when_shown(Function()
+                                           If Ui.question() IsNot Nothing Then CurrentMeterAddr = 246
+                                           Return Ui.question()?.butYes
+                                       End Function)
+                   Ui.click(MVConfig.butSendMeterData)
+                   Assert.Equal(CByte(ERROR_ACTION.EA_RETRY), ErrorAction)
+                   Assert.Equal("Send Complete", MVConfig.txtConfigStatus.Text)
+                   ' Close gives the send up.
+                   CurrentMeterAddr = 17
+                   Ui.click_when_shown(Function() Ui.question()?.butNo)
+                   Ui.click(MVConfig.butSendMeterData)
+                   CurrentMeterAddr = 246
+                   Assert.Equal(CByte(ERROR_ACTION.EA_CLOSE), ErrorAction)
+                   Assert.NotEqual("Send Complete", MVConfig.txtConfigStatus.Text)
                    MVConfig.Visible = False
                End Sub)
     End Sub

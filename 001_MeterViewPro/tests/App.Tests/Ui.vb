@@ -28,6 +28,7 @@ Public NotInheritable Class Ui
 
     Public Shared Sub Run(ByVal action As Action)
         Dim failure As Exception = Nothing
+        unanswered = Nothing
         marshal.Invoke(New MethodInvoker(Sub()
                                              Try
                                                  action()
@@ -36,21 +37,38 @@ Public NotInheritable Class Ui
                                              End Try
                                          End Sub))
         If failure IsNot Nothing Then Throw New Exception(failure.ToString(), failure)
+        If unanswered IsNot Nothing Then Throw New Exception("A window did not answer a click: " & unanswered)
     End Sub
 
+    Private Shared unanswered As String
+
     ''' <summary>
-    ''' Clicks a button of a modal dialog once it is up, from the dialog's own message loop.
+    ''' Clicks a button of a modal dialog once it is up, from the dialog's own message loop, as a
+    ''' user does: a window that does not answer is left with DialogResult Abort, and Run fails.
     ''' </summary>
     Public Shared Sub click_when_shown(ByVal button As Func(Of Button))
         Dim clicker As New System.Windows.Forms.Timer With {.Interval = 200}
         AddHandler clicker.Tick, Sub()
-                                     If button().Visible AndAlso button().FindForm().Visible Then
+                                     Dim target = button()
+                                     If target IsNot Nothing AndAlso target.Visible AndAlso target.FindForm().Visible Then
                                          clicker.Stop()
-                                         click(button())
+                                         If target.CanSelect Then
+                                             target.PerformClick()
+                                         Else
+                                             unanswered = target.Text
+                                             target.FindForm().DialogResult = DialogResult.Abort
+                                         End If
                                      End If
                                  End Sub
         clicker.Start()
     End Sub
+
+    ''' <summary>
+    ''' The question of the status window (Retry/Close, Yes/No) while it is asked.
+    ''' </summary>
+    Public Shared Function question() As frmActStat
+        Return Application.OpenForms.OfType(Of frmActStat)().FirstOrDefault(Function(form) form.Modal)
+    End Function
 
     ''' <summary>
     ''' Start-up, then Configure with no meter: the chosen type's default file, panels built.
