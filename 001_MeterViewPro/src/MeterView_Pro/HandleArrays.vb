@@ -2039,9 +2039,9 @@ Module HandleArrays
         dataIndex = get_data_array_index(locN)
         locI = sender.Tag
 
-        ' A click stores the opposite of the button's current Checked state and flips the button
-        ' to match, so each click toggles the manual relay state.
-        If radRelayOnOff(locI).Checked Then
+        ' A click stores the opposite of the stored state and sets the button to match, so each
+        ' click toggles the manual relay state (Mono flips Checked before Click despite AutoCheck).
+        If ActiveData2(locI + dataIndex).StrValue <> "0" Then
             ActiveData2(locI + dataIndex).StrValue = "0"
             radRelayOnOff(locI).Checked = False
         Else
@@ -2090,7 +2090,7 @@ Module HandleArrays
         locI = sender.Tag
 
         ' Toggles the stored digital output state the same way as srv_man_Relay_event.
-        If radDOOnOff(locI).Checked Then
+        If ActiveData2(locI + dataIndex).StrValue <> "0" Then
             ActiveData2(locI + dataIndex).StrValue = "0"
             radDOOnOff(locI).Checked = False
         Else

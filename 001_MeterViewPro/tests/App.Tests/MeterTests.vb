@@ -170,14 +170,26 @@ Public Class MeterTests
     End Sub
 
     <Fact>
-    Public Sub Force_manual_then_auto()
+    Public Sub Force_manual_with_relay_and_output_switched_by_hand_then_auto()
         Ui.Run(Sub()
                    configure_online()
                    Dim manual = Ui.data_index("ManualState")
                    Ui.click(MVConfig.butForceManual)
+                   ' Relay 1 on and off again, digital output 2 on; Force manual sends them (54..69).
+                   Ui.click(BuildPanels.radRelayOnOff(0))
+                   Ui.click(BuildPanels.radDOOnOff(1))
+                   Assert.True(BuildPanels.radRelayOnOff(0).Checked And BuildPanels.radDOOnOff(1).Checked)
+                   Ui.click(BuildPanels.radRelayOnOff(0))
+                   Assert.False(BuildPanels.radRelayOnOff(0).Checked)
+                   Ui.click(MVConfig.butForceManual)
+                   Dim relays = Ui.data_index("Array M"), outputs = Ui.data_index("Array D")
                    ActiveData2(manual).StrValue = "5"
-                   Assert.Equal("Ok", MVStartup.get_block_data(1, "ManualState"))
+                   ActiveData2(relays).StrValue = "5"
+                   ActiveData2(outputs + 1).StrValue = "5"
+                   Assert.Equal("Ok", MVStartup.get_block_data(17, "ManualState"))
                    Assert.Equal("1", ActiveData2(manual).StrValue)
+                   Assert.Equal("0", ActiveData2(relays).StrValue)
+                   Assert.Equal("1", ActiveData2(outputs + 1).StrValue)
                    Ui.click(MVConfig.butForceAuto)
                    Assert.Equal("Ok", MVStartup.get_block_data(1, "ManualState"))
                    Assert.Equal("0", ActiveData2(manual).StrValue)
