@@ -704,6 +704,8 @@ Partial Public Class MVMonitor
 
         Dim locIcon As Icon
 
+        ' A click on the Log File Name box reaches its hosted TextBox; Mono's menu item does not pass it on.
+        AddHandler txtMMLogFileName.TextBox.Click, AddressOf txtMMLogFileName_Click
         picLogo.ImageLocation = Application.StartupPath & LogoFileName
         picLogo.Load()
 
@@ -954,7 +956,7 @@ Partial Public Class MVMonitor
         e.Handled = True
     End Sub
 
-    Private Sub txtMMLogFileName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtMMLogFileName.Click
+    Private Sub txtMMLogFileName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         LogFileDialog.Title = "Log File Name"
         LogFileDialog.InitialDirectory = Application.StartupPath & "\Data Log\"

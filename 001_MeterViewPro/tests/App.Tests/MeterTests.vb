@@ -115,11 +115,20 @@ Public Class MeterTests
                    Assert.Equal("Disable", BuildPanels.txtDisplayData(15).Text)
                    Assert.Equal(Color.Red, BuildPanels.panRelayStatus(7).BackColor)
                    Assert.Equal(Color.MediumSeaGreen, BuildPanels.panRelayStatus(0).BackColor)
-                   ' Data log, one row a second.
+                   ' Data log, one row a second, to the file chosen by a click on the Log File Name
+                   ' box; Cancel keeps the default file.
+                   Ui.answer_file_dialog(MVMonitor.LogFileDialog, Nothing)
+                   Ui.click(MVMonitor.txtMMLogFileName.TextBox)
+                   Assert.Equal("USE_DEFAULT", MVStartupState.LastLogFile)
+                   Dim chosen = Ui.StartupFile("Data Log/chosen.csv")
+                   IO.File.Delete(chosen)
+                   Ui.answer_file_dialog(MVMonitor.LogFileDialog, chosen)
+                   Ui.click(MVMonitor.txtMMLogFileName.TextBox)
                    MVMonitor.cboMMLogInterval.SelectedIndex = 0
                    MVMonitor.cboMMLogUnits.SelectedIndex = 0
                    MVMonitor.butMMLogStart.PerformClick()
-                   Assert.True(Ui.wait_for(Function() IO.File.Exists(logFile) AndAlso If(IO.File.ReadAllLines(logFile).LastOrDefault(), "").StartsWith(Format(Now.Date, "MM")), 20000))
+                   Assert.True(Ui.wait_for(Function() IO.File.Exists(chosen) AndAlso If(IO.File.ReadAllLines(chosen).LastOrDefault(), "").StartsWith(Format(Now.Date, "MM")), 20000))
+                   Assert.False(IO.File.Exists(logFile))
                    MVMonitor.butMMLogPause.PerformClick()
                    Assert.Equal("Idle", MVMonitor.lblLogStatus.Text)
                    ' Stop Scan: the next tick shows "Stop" and asks nothing; then to Configure.

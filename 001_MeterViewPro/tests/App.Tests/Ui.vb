@@ -91,7 +91,8 @@ Public NotInheritable Class Ui
     End Sub
 
     ''' <summary>
-    ''' Answers the next showing of a file dialog with a file name and its OK button.
+    ''' Answers the next showing of a file dialog with a file name and its OK button, or with its
+    ''' Cancel button when the name is Nothing.
     ''' </summary>
     Public Shared Sub answer_file_dialog(ByVal dialog As FileDialog, ByVal fileName As String)
         Dim field = Function(name As String) GetType(FileDialog).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog)
@@ -100,6 +101,10 @@ Public NotInheritable Class Ui
                                     Dim form As Form = field("form")
                                     If form IsNot Nothing AndAlso form.Visible Then
                                         answer.Stop()
+                                        If fileName Is Nothing Then
+                                            DirectCast(field("cancelButton"), Button).PerformClick()
+                                            Exit Sub
+                                        End If
                                         DirectCast(field("fileNameComboBox"), ComboBox).Text = fileName
                                         DirectCast(field("openSaveButton"), Button).PerformClick()
                                     End If
