@@ -369,16 +369,19 @@ Partial Public Class MVConfig
         End If
 
         LinesPerPage = CInt(PrintAreaHeight / printFont.Height)
-        PrintRect = New RectangleF(MarginLeft, MarginTop, PrintAreaWidth, PrintAreaHeight)
+        ' The page is laid out in points (72 an inch, from the page settings' hundredths of an
+        ' inch): Mono's printing measures in the page unit but places text in points.
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        PrintRect = New RectangleF(MarginLeft * 0.72F, MarginTop * 0.72F, PrintAreaWidth * 0.72F, PrintAreaHeight * 0.72F)
         TXTFormat = New StringFormat(StringFormatFlags.LineLimit)
 
         ReDim TabStops(3) 'Set up tab stops
         ' SetTabStops offsets are relative to the previous stop, so the columns fall at 250, 350,
-        ' 450 and 550 hundredths of an inch.
-        TabStops(0) = 250 : TabStops(1) = 100 : TabStops(2) = 100 : TabStops(3) = 100
+        ' 450 and 550 hundredths of an inch (180, 252, 324 and 396 points).
+        TabStops(0) = 180 : TabStops(1) = 72 : TabStops(2) = 72 : TabStops(3) = 72
         TXTFormat.SetTabStops(0, TabStops)
 
-        PSize = New SizeF(PrintAreaWidth, PrintAreaHeight)
+        PSize = PrintRect.Size
         ' MeasureString is given the same text, size and LineLimit format that DrawString uses, so
         ' CharsPrinted counts only the characters in whole lines that fit on this page. A line
         ' that would be cut off at the bottom is left for the next page.

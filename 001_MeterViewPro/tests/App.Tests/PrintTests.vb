@@ -1,10 +1,14 @@
+Imports System.Text.RegularExpressions
+
 ''' <summary>
-''' Print Configuration: the report and its paging, printed to the CUPS PDF printer.
+''' Print Configuration: the report and its paging, printed to the CUPS PDF printer (PDFs in ~/PDF).
 ''' </summary>
 Public Class PrintTests
 
     <Fact>
-    Public Sub Configuration_report_is_printed_page_by_page()
+    Public Sub Configuration_report_is_printed_whole_page_by_page()
+        Dim pdfFolder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim before = If(IO.Directory.Exists(pdfFolder), IO.Directory.GetFiles(pdfFolder), New String() {})
         Ui.Run(Sub()
                    Ui.configure_offline(3)
                    Dim pages = 0
@@ -28,6 +32,43 @@ Public Class PrintTests
                    Assert.True(lastPageEnds)
                    MVConfig.Visible = False
                End Sub)
+        ' Every line of the report stands whole in the PDF, in order: none lost at a page break.
+        Dim printed As List(Of String) = Nothing
+        Dim deadline = Date.Now.AddSeconds(60)
+        Do While printed Is Nothing AndAlso Date.Now < deadline
+            Threading.Thread.Sleep(500)
+            Dim pdf = If(IO.Directory.Exists(pdfFolder), IO.Directory.GetFiles(pdfFolder).Except(before).FirstOrDefault(), Nothing)
+            If pdf IsNot Nothing Then printed = pdf_lines(pdf)
+        Loop
+        Assert.NotNull(printed)
+        Dim at = 0
+        For Each line In PrintStr.Split(ChrW(10)).Select(AddressOf squeeze).Where(Function(text) text <> "")
+            at = printed.IndexOf(line, at)
+            Assert.True(at >= 0, "Not in the PDF: " & line)
+            at += 1
+        Next
     End Sub
+
+    ''' <summary>
+    ''' The lines of a complete PDF as pdftotext lays them out, or Nothing while it is being written.
+    ''' </summary>
+    Private Shared Function pdf_lines(ByVal pdf As String) As List(Of String)
+        Dim info As New ProcessStartInfo("pdftotext", "-layout """ & pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .StandardOutputEncoding = Text.Encoding.UTF8}
+        Using reader = Process.Start(info)
+            Dim text = reader.StandardOutput.ReadToEnd()
+            reader.WaitForExit()
+            If reader.ExitCode <> 0 Then Return Nothing
+            Return text.Split(ChrW(10)).Select(AddressOf squeeze).ToList()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' A line without its tabs and spaces (a tab stop can leave none in the PDF's text), and with
+    ''' ligatures ("ﬁ") as letters.
+    ''' </summary>
+    Private Shared Function squeeze(ByVal line As String) As String
+        Dim letters = Regex.Replace(line, "[\uFB00-\uFB04]", Function(ligature) {"ff", "fi", "fl", "ffi", "ffl"}(AscW(ligature.Value) - &HFB00))
+        Return Regex.Replace(letters, "\s+", "")
+    End Function
 
 End Class
