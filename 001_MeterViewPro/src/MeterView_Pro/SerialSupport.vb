@@ -1741,6 +1741,7 @@ Public Class SerialSupport
             Abort = False
             ' Lets the Meter ID read skip the register-map test in setup_req_block.
             AnyMeterType = True 'Allow the start_req to send meter type request
+            CommError = 0
             Me.start_req(1, "Meter ID")
             Dim MLoopFlag As Boolean = True
             ' This loop has no time limit of its own. It ends only when the exchange returns to
@@ -1804,6 +1805,7 @@ Public Class SerialSupport
             End Try
         End If
         If MeterConnected Then
+            CommError = 0
             start_req(1, "Meter ID")
             MLoopFlag = True
             While MLoopFlag

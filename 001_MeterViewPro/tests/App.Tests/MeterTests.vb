@@ -246,6 +246,23 @@ Public Class MeterTests
                    CurrentMeterAddr = 246
                    Assert.Equal(CByte(ERROR_ACTION.EA_CLOSE), ErrorAction)
                    Assert.NotEqual("Send Complete", MVConfig.txtConfigStatus.Text)
+                   ' Close gives a read up too; once the meter answers, Get Meter Data and the
+                   ' Connection dialog's check reach it again.
+                   CurrentMeterAddr = 17
+                   Ui.click_when_shown(Function() Ui.question()?.butNo)
+                   Ui.click(MVConfig.butGetMeterData)
+                   CurrentMeterAddr = 246
+                   Assert.Equal(CByte(ERROR_ACTION.EA_CLOSE), ErrorAction)
+                   Ui.click(MVConfig.butGetMeterData)
+                   Assert.Equal("Data loaded from meter", MVConfig.txtConfigStatus.Text)
+                   CurrentMeterAddr = 17
+                   Ui.click_when_shown(Function() Ui.question()?.butNo)
+                   Ui.click(MVConfig.butGetMeterData)
+                   SerialSupport.init_serial()
+                   SerialSupport.cboComPort.Text = StandInMeter.Port
+                   set_cbo_index(SerialSupport.cboMeterID, 245)
+                   Ui.click(SerialSupport.butReadMeterSerialSettings)
+                   Assert.Equal("Connected", SerialSupport.lblConnectStatus.Text)
                    MVConfig.Visible = False
                End Sub)
     End Sub
