@@ -12,17 +12,24 @@ Public NotInheritable Class Ui
     Private Shared Function start_ui_thread() As Control
         Dim made As Control = Nothing
         Dim ready As New ManualResetEvent(False)
+        Dim context As New ApplicationContext()
         Dim uiThread As New Thread(Sub()
                                        made = New Control()
                                        made.CreateControl()
                                        Dim handle = made.Handle
                                        ready.Set()
-                                       Application.Run()
+                                       Application.Run(context)
                                    End Sub)
         uiThread.IsBackground = True
         uiThread.SetApartmentState(ApartmentState.STA)
         uiThread.Start()
         ready.WaitOne()
+        ' The loop ends, forms left as they are, before the test domain is unloaded: an abort of the
+        ' thread in the middle of a message now and then hung the unload.
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub()
+                                                             made.Invoke(New MethodInvoker(AddressOf context.ExitThread))
+                                                             uiThread.Join()
+                                                         End Sub
         Return made
     End Function
 
