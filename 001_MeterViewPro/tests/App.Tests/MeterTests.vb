@@ -226,6 +226,18 @@ Public Class MeterTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Clicks the button with the meter not answering (address 17), answers Close to the question,
+    ''' then puts the meter's address back.
+    ''' </summary>
+    Private Shared Sub close_a_failed(ByVal action As Button)
+        CurrentMeterAddr = 17
+        Ui.click_when_shown(Function() Ui.question()?.butNo)
+        Ui.click(action)
+        CurrentMeterAddr = 246
+        Assert.Equal(CByte(ERROR_ACTION.EA_CLOSE), ErrorAction)
+    End Sub
+
     <Fact>
     Public Sub Failed_exchange_asks_Retry_or_Close()
         Ui.Run(Sub()
@@ -240,24 +252,14 @@ Public Class MeterTests
                    Assert.Equal(CByte(ERROR_ACTION.EA_RETRY), ErrorAction)
                    Assert.Equal("Send Complete", MVConfig.txtConfigStatus.Text)
                    ' Close gives the send up.
-                   CurrentMeterAddr = 17
-                   Ui.click_when_shown(Function() Ui.question()?.butNo)
-                   Ui.click(MVConfig.butSendMeterData)
-                   CurrentMeterAddr = 246
-                   Assert.Equal(CByte(ERROR_ACTION.EA_CLOSE), ErrorAction)
+                   close_a_failed(MVConfig.butSendMeterData)
                    Assert.NotEqual("Send Complete", MVConfig.txtConfigStatus.Text)
                    ' Close gives a read up too; once the meter answers, Get Meter Data and the
                    ' Connection dialog's check reach it again.
-                   CurrentMeterAddr = 17
-                   Ui.click_when_shown(Function() Ui.question()?.butNo)
-                   Ui.click(MVConfig.butGetMeterData)
-                   CurrentMeterAddr = 246
-                   Assert.Equal(CByte(ERROR_ACTION.EA_CLOSE), ErrorAction)
+                   close_a_failed(MVConfig.butGetMeterData)
                    Ui.click(MVConfig.butGetMeterData)
                    Assert.Equal("Data loaded from meter", MVConfig.txtConfigStatus.Text)
-                   CurrentMeterAddr = 17
-                   Ui.click_when_shown(Function() Ui.question()?.butNo)
-                   Ui.click(MVConfig.butGetMeterData)
+                   close_a_failed(MVConfig.butGetMeterData)
                    SerialSupport.init_serial()
                    SerialSupport.cboComPort.Text = StandInMeter.Port
                    set_cbo_index(SerialSupport.cboMeterID, 245)
