@@ -394,13 +394,14 @@ namespace ScanView.Twain32
             try
             {
                 var result = dsm(appIdentity, sourceIdentity, DG_CONTROL, DAT_USERINTERFACE, MSG_ENABLEDS, ui);
-                // CHECKSTATUS is also accepted, since the source was enabled anyway.
+                // CHECKSTATUS is also accepted, since the source was enabled anyway; without a
+                // window asked for, it means the source could not hide its own and shows it.
                 if (result == TWRC_SUCCESS || result == TWRC_CHECKSTATUS)
                 {
                     sourceEnabled = true;
-                    showingUi = showUi;
+                    showingUi = showUi || result == TWRC_CHECKSTATUS;
                     // Tells the caller a driver window is open.
-                    if (showUi) Output.Add("ui");
+                    if (showingUi) Output.Add("ui");
                     return true;
                 }
                 return false;

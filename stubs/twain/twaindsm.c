@@ -1,7 +1,8 @@
 /* Stand-in for the TWAIN data source manager (TWAINDSM.dll / twain_32.dll) and its scanners, for
  * the scanner helper Twain32.exe. DSM_Entry answers the triplets the helper sends. The sources are
  * named in TWAIN_SOURCES, separated by ';' (default "Stand-in Flatbed;Stand-in Feeder*"); a name
- * ending in '*' is a source that only scans with its own window shown. A scan takes
+ * ending in '*' is a source that only scans with its own window shown, one ending in '+' a source
+ * that cannot hide its window: it answers a windowless enable with check-status. A scan takes
  * TWAIN_SCAN_MS milliseconds (default 1000) after the source is enabled, then hands over one page
  * computed from the resolution, pixel type, brightness and area that were set: a 24-bit packed
  * DIB in a global block (gray and black-and-white pages as 24-bit pixels of those values). */
@@ -42,6 +43,7 @@ int GlobalUnlock(void *handle);
 #define MSG_RESET 0x0704
 #define TWRC_SUCCESS 0
 #define TWRC_FAILURE 1
+#define TWRC_CHECKSTATUS 2
 #define TWRC_DSEVENT 4
 #define TWRC_NOTDSEVENT 5
 #define TWRC_XFERDONE 6
@@ -101,7 +103,7 @@ static void load_sources(void)
     sourceCount = 0;
     for (name = strtok_r(names, ";", &rest); name != NULL && sourceCount < MAX_SOURCES; name = strtok_r(NULL, ";", &rest)) {
         size_t length = strlen(name);
-        sourceNeedsUi[sourceCount] = length > 0 && name[length - 1] == '*';
+        sourceNeedsUi[sourceCount] = length == 0 ? 0 : name[length - 1] == '*' ? 1 : name[length - 1] == '+' ? 2 : 0;
         if (sourceNeedsUi[sourceCount])
             name[--length] = 0;
         strncpy(sourceNames[sourceCount], name, 33);
@@ -242,13 +244,13 @@ uint16_t DSM_Entry(TW_IDENTITY *origin, TW_IDENTITY *destination, uint32_t group
         return TWRC_SUCCESS;
     }
     if (dataType == DAT_USERINTERFACE && message == MSG_ENABLEDS) {
-        if (sourceNeedsUi[openSource] && ((TW_USERINTERFACE *)data)->ShowUI == 0)
+        if (sourceNeedsUi[openSource] == 1 && ((TW_USERINTERFACE *)data)->ShowUI == 0)
             return fail(TWCC_BADCAP);
         enabled = 1;
         pageReady = 0;
         pending = feeder ? 2 : 1;
         clock_gettime(CLOCK_MONOTONIC, &enabledAt);
-        return TWRC_SUCCESS;
+        return sourceNeedsUi[openSource] == 2 && ((TW_USERINTERFACE *)data)->ShowUI == 0 ? TWRC_CHECKSTATUS : TWRC_SUCCESS;
     }
     if (dataType == DAT_USERINTERFACE && message == MSG_DISABLEDS) {
         enabled = 0;

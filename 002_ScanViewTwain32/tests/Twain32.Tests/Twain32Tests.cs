@@ -87,6 +87,10 @@ public class Twain32Tests
         Assert.Equal(0, result.ExitCode);
         Assert.Equal("ui", result.Out.Trim());
         Assert.True(File.Exists(file));
+        // One that cannot hide its window shows it though none was asked for.
+        var shown = Run("scan --source Viewer --out " + OutFile("shown") + " --dpi 20", "", ("TWAIN_SOURCES", "Viewer+"));
+        Assert.Equal(0, shown.ExitCode);
+        Assert.Equal("ui", shown.Out.Trim());
     }
 
     [Fact]
