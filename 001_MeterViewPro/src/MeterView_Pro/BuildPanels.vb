@@ -450,7 +450,7 @@ Module BuildPanels
                 txtDisplayFract(Item).Visible = True
                 lblDisplayFract(Item).Visible = True
                 'see if 8th of 16th mode is setup for display format of feet-inches fractions
-                If ActiveData2(MonMathIndex + Item).StrValue = "1" Then
+                If ActiveData2(MonMathIndex + Ch1PosAdj).StrValue = "1" Then
                     lblDisplayFract(Item).Text = "16th"
                 Else
                     lblDisplayFract(Item).Text = "8th"
@@ -890,7 +890,7 @@ Module BuildPanels
                 chkMathF2AllPVs(MKey, chkcount).Tag = MKey * 4 + chkcount
                 chkMathF2AllPVs(MKey, chkcount).Height = 17 * HeightScale
                 chkMathF2AllPVs(MKey, chkcount).Width = 38 * WidthScale
-                chkMathF2AllPVs(MKey, chkcount).Location = New Point(Math_adder_x + 90 + (chkcount * 45), (Math_func_y) * HeightScale)
+                chkMathF2AllPVs(MKey, chkcount).Location = New Point((Math_adder_x + 90 + (chkcount * 45)) * WidthScale, (Math_func_y) * HeightScale)
                 AddHandler chkMathF2AllPVs(MKey, chkcount).Click, AddressOf chkMathF2AllPVs_Click
                 MVConfig.tabMath.TabPages(MKey).Controls.Add(chkMathF2AllPVs(MKey, chkcount))
             Next

@@ -147,10 +147,8 @@ Module HandleArrays
             End If
         Next
 
-        'temp code
-        If chkSmallDispList(validIndex).Checked Then
-            ActiveData2(arrayIndex + validIndex).StrValue = validIndex
-        Else
+        ' The entry after the packed list stays blank (16); with all sixteen checked there is none.
+        If validIndex < 16 Then
             ActiveData2(arrayIndex + validIndex).StrValue = 16
         End If
 
@@ -1593,6 +1591,8 @@ Module HandleArrays
         ' &HFFC7 clears bits 3 to 5 only. The assignment, FS and break bits stay as stored.
         currentMode = CUShort(ActiveData2(dataIndex).StrValue) And &HFFC7 'keep rest of word
 
+        ' With reset off, set_relay_frames shows every action above 0 one entry lower.
+        If Not RelayResetOn(locI) And currentact > 0 Then currentact = currentact + 1
         ' Entry 6 is stored as 7; set_relay_frames maps 7 back to 6.
         If currentact = 6 Then currentact = currentact + 1
 

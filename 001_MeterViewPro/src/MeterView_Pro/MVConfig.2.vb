@@ -160,9 +160,8 @@ Retry:
             FileClose(2)
         End If
 
-        ' This runs whether or not the dialog was confirmed, because the FileName was cleared
-        ' before the dialog was shown.
-        MVStartupState.LastFile = MVStartup.SaveFileDialog1.FileName
+        ' A cancelled dialog leaves the cleared FileName, and the last file stays as it was.
+        If MVStartup.SaveFileDialog1.FileName <> "" Then MVStartupState.LastFile = MVStartup.SaveFileDialog1.FileName
 
     End Sub
 
@@ -235,6 +234,7 @@ Retry:
             txtConfigStatus.Text = "Default File Saved"
             txtDataFileName.Text = ""
         Catch ex As Exception
+            FileClose(1)
             frmActStat.action_status("Default File Save Error", 0)
             txtConfigStatus.Text = "Default File Save Error"
             txtDataFileName.Text = ""

@@ -399,6 +399,8 @@ Partial Public Class MVConfig
             ' CharIndex is a form field that keeps its value between jobs.
             CharIndex = 0
         End If
+        printFont.Dispose()
+        TXTFormat.Dispose()
     End Sub
 
     Private Sub cboMainDisplay_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cboMainDisplay.KeyPress

@@ -71,7 +71,7 @@ Public Class MVCustomMon
             set_cboM_index(MeterView_Pro.MVMonitor.cboMMLogInterval, MVStartupState.LogInterval - 1)
             set_cboM_index(MeterView_Pro.MVMonitor.cboMMLogUnits, MVStartupState.LogUnits)
             MeterView_Pro.MVMonitor.LogTime = Now()
-            MeterView_Pro.MVMonitor.LogTime.AddSeconds(MeterView_Pro.MVMonitor.log_interval())
+            MeterView_Pro.MVMonitor.LogTime = MeterView_Pro.MVMonitor.LogTime.AddSeconds(MeterView_Pro.MVMonitor.log_interval())
             MeterView_Pro.MVMonitor.butMMLogStart.Enabled = True
             MeterView_Pro.MVMonitor.butMMLogPause.Enabled = False
             MeterView_Pro.MVMonitor.IntervalToolStripMenuItem.Enabled = True
@@ -222,8 +222,11 @@ Public Class MVCustomMon
 
             ' The record is read whole, so its layout must match what Save Custom File writes.
             FileOpen(5, diagLoadCustom.FileName, OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
-            FileGet(5, MonCustomData)
-            FileClose(5)
+            Try
+                FileGet(5, MonCustomData)
+            Finally
+                FileClose(5)
+            End Try
             ' The file's group title only reaches the text box. It takes effect when Set stores
             ' it.
             txtGroupTitle.Text = MonCustomData.GroupTitle

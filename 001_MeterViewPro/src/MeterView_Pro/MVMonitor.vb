@@ -128,6 +128,12 @@ Partial Public Class MVMonitor
         ' 2000 + 7000 = 9000 ms. Rearming here makes the next tick a retry after a comm failure.
         tmrMonTimer2.Interval = (Convert.ToInt32(ActiveData2(locDPIndex).StrValue) * 100) + 7000
         tmrMonTimer2.Enabled = True
+        ' A Configure request deferred by the failed cycle is carried out now that it has ended.
+        If GotoConfigFlag Then
+            GotoConfigFlag = False
+            UpdateBusy = False
+            ToolStripMenuItem3_Click(Nothing, EventArgs.Empty)
+        End If
 
     End Sub
 
@@ -459,7 +465,7 @@ Partial Public Class MVMonitor
             For x = 0 To 19
                 locDPName = "PV DispDP"
                 locDPIndex = get_data_array_index(locDPName)
-                locPointer = get_value_in_name(locDPIndex)
+                locPointer = x
                 set_cbo_index(cboDispDP(locPointer), ActiveData2(locDPIndex + locPointer).StrValue)
             Next
             ChangeFromMonitor = False
@@ -570,7 +576,7 @@ Partial Public Class MVMonitor
                         LogStream = New IO.StreamWriter(LogStr, True)
                     End If
 
-                    LogStr = Format(Now(), "MM/dd/yy hh:mm:ss") & ","
+                    LogStr = Format(Now(), "MM/dd/yy HH:mm:ss") & ","
                     For x = 0 To MonChanCount - 1
                         addr = MVStartupState.Items(x)
                         locDPIndex = get_data_array_index("PV Display Format")
@@ -887,7 +893,7 @@ Partial Public Class MVMonitor
             For x = 0 To 19
                 locDPName = "PV DispDP"
                 locDPIndex = get_data_array_index(locDPName)
-                locPointer = get_value_in_name(locDPIndex)
+                locPointer = x
                 set_cbo_index(cboDispDP(locPointer), ActiveData2(locDPIndex + locPointer).StrValue)
             Next
             ChangeFromMonitor = False

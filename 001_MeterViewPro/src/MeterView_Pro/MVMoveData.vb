@@ -242,8 +242,10 @@ Module MVMoveData
 
                         'store scale values in the data
                         ActiveData2(ColIdx + RowCount).StrValue = MeasureStr
-                    ElseIf Not MeasureStr.Contains(",") Then
-                        valueF = MyRange.Value
+                    Else
+                        ' A feet/inch channel takes a plain decimal or the feet,inch,fraction text
+                        ' that excel_out wrote for it.
+                        valueF = If(MeasureStr.Contains(","), CSng(convert_feet_to_decimal(MeasureStr, ColIdx + RowCount)), MyRange.Value)
 
                         MeasureStr = get_format_string(DPea, valueF)
 
@@ -416,7 +418,7 @@ EndRead:
                 Continue For
             End If
 
-            MyRange = WrkSheet.Range("A5:C5")
+            MyRange = WrkSheet.Range("A" & RowIndex & ":C" & RowIndex)
             MyRange.Merge(True)
             If TrueScaleCount < MAXPVCHAN Then
                 ' Keep "PV " and "Math " with one space. excel_in reads the number from character

@@ -748,7 +748,7 @@ Public Class MVStartup
             ' The same bytes are also registered with GDI for this process, alongside the
             ' PrivateFontCollection copy. numFonts receives the count.
             AddFontMemResourceEx(fontMemPointer, fontData.Length, 0, numFonts)
-            System.Runtime.InteropServices.Marshal.FreeHGlobal(fontMemPointer)
+            ' The memory is not freed: the collection draws from it for as long as the program runs.
         Next
 
 

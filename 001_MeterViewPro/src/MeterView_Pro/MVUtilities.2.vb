@@ -572,7 +572,7 @@ Partial Module MVUtilities
             "Modbus Poll Time", "", PG.AllModels, PRT_SRC.SCREEN_TEXT, False)
 
         fill_record(LocalIndex, "Modbus Resp Time", 7563, 0, DATA_TYPES.UINT16, READ_WRITE.RW _
-            , MVConfig.txtMBSResponseTime, "5000", 0.0, 4999, 1, SCALE_32_SIZE, "Select Modbus response time out", _
+            , MVConfig.txtMBSResponseTime, "5000", 0.0, 5000, 1, SCALE_32_SIZE, "Select Modbus response time out", _
             "Modbus Response Time", "", PG.AllModels, PRT_SRC.SCREEN_TEXT, False)
         fill_record(LocalIndex, "Scan AutoMan", 7564, 0, DATA_TYPES.UINT16, READ_WRITE.RW _
             , MVConfig.radAutoScan, "0", 0, 1, 29, SCALE_32_SIZE, "Select scan auto or manual", _
@@ -1300,7 +1300,7 @@ Partial Module MVUtilities
         PrintList(344) = "Math Units"
         PrintList(345) = "Math Display Format"
         PrintList(346) = "Math DispDP"
-        PrintList(347) = "Math Float"
+        PrintList(347) = "Math FloatDP"
         PrintList(348) = "Math LINSQR"
         ' Every Math section ends with "Math1 Scale", whose report label is "Math x Scales".
         PrintList(349) = "Math1 Scale"
@@ -1317,7 +1317,7 @@ Partial Module MVUtilities
         PrintList(358) = "Math Units"
         PrintList(359) = "Math Display Format"
         PrintList(360) = "Math DispDP"
-        PrintList(361) = "Math Float"
+        PrintList(361) = "Math FloatDP"
         PrintList(362) = "Math LINSQR"
         PrintList(363) = "Math1 Scale"
 
@@ -1332,7 +1332,7 @@ Partial Module MVUtilities
         PrintList(372) = "Math Units"
         PrintList(373) = "Math Display Format"
         PrintList(374) = "Math DispDP"
-        PrintList(375) = "Math Float"
+        PrintList(375) = "Math FloatDP"
         PrintList(376) = "Math LINSQR"
         PrintList(377) = "Math1 Scale"
 
@@ -1349,7 +1349,7 @@ Partial Module MVUtilities
 
         PrintList(387) = "Math Display Format"
         PrintList(388) = "Math DispDP"
-        PrintList(389) = "Math Float"
+        PrintList(389) = "Math FloatDP"
         PrintList(390) = "Math LINSQR"
         PrintList(391) = "Math1 Scale"
 

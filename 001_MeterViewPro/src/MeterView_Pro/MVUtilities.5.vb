@@ -255,6 +255,7 @@ Partial Module MVUtilities
             CommLogStream.WriteLine(FName)
             CommLogStream.Close()
         Catch ex As Exception
+            If CommLogStream IsNot Nothing Then CommLogStream.Close()
         End Try
     End Sub
     ''' <summary>

@@ -225,6 +225,8 @@ Public Class SerialSupport
                 tmpstr = "Response"
                 tmptwo = "ERROR"
                 write_com_log_string(tmpstr, tmptwo)
+            Else
+                SendStatus = LastSendStatus 'return to send status before the error reply
             End If
         ElseIf SendStatus = SEND_STATUS.SS_COMM_OVERRUN_ERROR Then
             tmpstr = "Port Overrun"
@@ -284,8 +286,7 @@ Public Class SerialSupport
                         frmActStat.action_status("Error - PC serial port is closed", 0)
                         MeterConnected = False
                         ComPortReady = False
-                        ' Returns NONE with the retry count and timers left as they were.
-                        Exit Function
+                        ' The failed write counts as an attempt, so the retries run out as with no reply.
                     End Try
                 End If
                 ' Assumes 10 bits per character on the line. At 9600 baud that is 1.04 ms, and
@@ -338,7 +339,9 @@ Public Class SerialSupport
                 LastSendStatus = SendStatus
                 SendStatus = SEND_STATUS.SS_COMM_OVERRUN_ERROR
                 Me.RecPos = 0
-                Me.MeterPort.DiscardInBuffer()
+                ' A port that fails here (its adapter unplugged, say) fails a discard too: it is
+                ' closed, and build_packet opens it again for the next request.
+                Me.MeterPort.Close()
                 Exit Sub
             End Try
 
@@ -370,7 +373,7 @@ Public Class SerialSupport
                     LastSendStatus = SendStatus
                     SendStatus = SEND_STATUS.SS_COMM_OVERRUN_ERROR
                     Me.RecPos = 0
-                    Me.MeterPort.DiscardInBuffer()
+                    Me.MeterPort.Close()
                     Exit Sub
                 End Try
 
@@ -690,7 +693,7 @@ Public Class SerialSupport
                 If build_packet(CurrentMeterAddr, REQ_DATA3, BlockStartReg, DataToGo, BlockRegCount) Then
                     Me.SendStatus = SEND_STATUS.SS_WF_RESPONSE
                 Else
-                    Me.SendStatus = SEND_STATUS.SS_COMM_ERROR
+                    Me.SendStatus = SEND_STATUS.SS_BUILD_ERROR
                 End If
                 Me.RecPos = 0
             End If
@@ -736,7 +739,7 @@ Public Class SerialSupport
                 If build_packet(CurrentMeterAddr, REQ_DATA3, BlockStartReg, DataToGo, BlockRegCount) Then
                     Me.SendStatus = SEND_STATUS.SS_WF_RESPONSE
                 Else
-                    Me.SendStatus = SEND_STATUS.SS_COMM_ERROR
+                    Me.SendStatus = SEND_STATUS.SS_BUILD_ERROR
                 End If
                 Me.RecPos = 0
             End If
@@ -927,7 +930,7 @@ Public Class SerialSupport
                 If build_packet(CurrentMeterAddr, WRITE_DATA10, BlockStartReg, DataToGo, BlockRegCount) Then
                     Me.SendStatus = SEND_STATUS.SS_WF_ACK
                 Else
-                    Me.SendStatus = SEND_STATUS.SS_COMM_ERROR
+                    Me.SendStatus = SEND_STATUS.SS_BUILD_ERROR
                 End If
                 Me.RecPos = 0
             End If
@@ -974,7 +977,7 @@ Public Class SerialSupport
                 If build_packet(CurrentMeterAddr, WRITE_DATA10, BlockStartReg, DataToGo, BlockRegCount) Then
                     Me.SendStatus = SEND_STATUS.SS_WF_ACK
                 Else
-                    Me.SendStatus = SEND_STATUS.SS_COMM_ERROR
+                    Me.SendStatus = SEND_STATUS.SS_BUILD_ERROR
                 End If
                 Me.RecPos = 0
             End If
@@ -1005,12 +1008,12 @@ Public Class SerialSupport
                 If DataInc = Me.ARIndex Then
                     DataInc = Me.ARIndex
                 End If
-                ' Before the composite entry is sent, its value is copied from Relay Multi Source.
+                ' Before the eight composite entries are sent, each is copied from its Relay Multi Source entry.
                 If ActiveData2(Me.ARIndex).Name = "Multi Source Write:0" Then
                     DataItemIndex = get_data_array_index("Multi Source Write")
                     SourceItemIndex = get_data_array_index("Relay Multi Source")
                     For TempDataIndex = 0 To 7
-                        ActiveData2(DataItemIndex).StrValue = ActiveData2(SourceItemIndex).StrValue
+                        ActiveData2(DataItemIndex + TempDataIndex).StrValue = ActiveData2(SourceItemIndex + TempDataIndex).StrValue
                     Next
                 End If
                 'Checks complete
@@ -1137,7 +1140,7 @@ Public Class SerialSupport
     ''' <summary>
     ''' Builds a Modbus RTU request in DataOut, opening the port if needed, and arms the counters
     ''' comm_service uses. Returns False only when the port cannot be opened; callers then set
-    ''' SS_COMM_ERROR.
+    ''' SS_BUILD_ERROR, which comm_service turns into SS_COMM_ERROR with its CommError flag.
     ''' </summary>
     Public Function build_packet(ByVal MAddr As Byte, ByVal Cmd As Byte, ByVal Reg As Short, ByRef locData() As Byte, ByVal DataCount As Short) As Boolean
         Dim CRC, j As UShort

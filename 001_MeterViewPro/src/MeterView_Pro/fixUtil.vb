@@ -167,8 +167,9 @@ Module fixUtil
             dlt_sixteenth = denom - 1
         End If
 
-        ' This comma format is what convert_feet_to_decimal and chk_limits_feet parse.
-        convert_decimal_to_feet = dlt_ft.ToString & "," & dlt_in.ToString & "," & dlt_sixteenth.ToString
+        ' This comma format is what convert_feet_to_decimal and chk_limits_feet parse. Between -1
+        ' and 0 the sign stays on the feet as "-0".
+        convert_decimal_to_feet = If(neg_sign And dlt_ft = 0 And dlt_in + dlt_sixteenth > 0, "-0", dlt_ft.ToString) & "," & dlt_in.ToString & "," & dlt_sixteenth.ToString
     End Function
     ''' <summary>
     ''' Inverse of convert_decimal_to_feet. A part CInt cannot convert, such as the empty part after
@@ -211,6 +212,8 @@ Module fixUtil
                 Catch exc As Exception
                     s1 = 0
                 End Try
+                ' The sign sits on the feet only, so "-5,3,0" is -5.25: the inches count away from 0.
+                If outStr(0).Trim().StartsWith("-") Then s1 = -s1
                 sVal = sVal + s1
             End If
             If (outStr.Length > 2) Then
@@ -225,6 +228,7 @@ Module fixUtil
                 Catch exc As Exception
                     s1 = 0
                 End Try
+                If outStr(0).Trim().StartsWith("-") Then s1 = -s1
                 sVal = sVal + s1
             End If
 
@@ -1225,7 +1229,7 @@ Module fixUtil
 
         branchWise = get_format_string(currentDP, maxChar)
         ' update to handle scaling
-        maxValue = (CInt(branchWise) * (10 ^ currentDP))
+        maxValue = Math.Round(CSng(branchWise) * (10 ^ currentDP))
 
         ' check for AOUT scale error - show last valid entry if error
         If Meter_Options(1) Then
@@ -1262,12 +1266,12 @@ Module fixUtil
 
         If Meter_Options(16) Then
             If (dataIndex = get_data_array_index("CH3 AoutOutput_1")) And (MVUtilities.ActiveData2(dataIndex + 1).StrValue = maxValue) Then
-                tstControl.Text = LastCH1AoutO1
+                tstControl.Text = LastCH3AoutO1
                 MVConfig.txtConfigStatus.Text = "Aout Scale error"
                 MVConfig.start_stat_TO(1500)
                 Return valLen
             ElseIf (dataIndex = get_data_array_index("CH3 AoutOutput_2")) And (MVUtilities.ActiveData2(dataIndex - 1).StrValue = maxValue) Then
-                tstControl.Text = LastCH1AoutO2
+                tstControl.Text = LastCH3AoutO2
                 MVConfig.txtConfigStatus.Text = "Aout Scale error"
                 MVConfig.start_stat_TO(1500)
                 Return valLen
@@ -1292,13 +1296,13 @@ Module fixUtil
             tstControl.Text = branchWise
         End If
         valLen = Len(tstControl.Text)
-        ' Float entries store the text; integer entries store the value times 10^DP, e.g. 12.3
-        ' with 2 places stores 1230. Other formats are not written.
+        ' Float entries store the text; integer entries store the value times 10^DP, rounded to the
+        ' register's whole number, e.g. 12.3 with 2 places stores 1230. Other formats are not written.
         Select Case (MVUtilities.ActiveData2(dataIndex).DataFormat)
             Case DATA_TYPES.DT_FLOAT
                 MVUtilities.ActiveData2(dataIndex).StrValue = branchWise
             Case DATA_TYPES.DT_UINT, DATA_TYPES.DT_INT, DATA_TYPES.DT_BYTE, DATA_TYPES.DT_LONG
-                MVUtilities.ActiveData2(dataIndex).StrValue = CSng(branchWise) * (10 ^ (currentDP))
+                MVUtilities.ActiveData2(dataIndex).StrValue = Math.Round(CSng(branchWise) * (10 ^ (currentDP)))
 
         End Select
         Return valLen

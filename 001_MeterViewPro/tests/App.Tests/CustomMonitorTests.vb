@@ -33,4 +33,23 @@ Public Class CustomMonitorTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Monitor_row_shows_the_fraction_of_its_own_channel()
+        Ui.Run(Sub()
+                   Ui.configure_offline(0)
+                   ' PV 1 in eighths, PV 5 in sixteenths; the first row monitors PV 5.
+                   Dim format = Ui.data_index("PV Display Format")
+                   ActiveData2(format).StrValue = "2"
+                   ActiveData2(format + 4).StrValue = "1"
+                   Ui.click(MVCustomMon.butSetDefaults)
+                   BuildPanels.cboMonItem(0).SelectedIndex = 4
+                   Ui.click(MVCustomMon.butOK)
+                   Assert.Equal(CByte(4), MVStartupState.Items(0))
+                   Assert.Equal("16th", BuildPanels.lblDisplayFract(0).Text)
+                   ' Set restarts the polling of the monitor, which is not shown here.
+                   MVMonitor.tmrMonTimer2.Enabled = False
+                   MVConfig.Visible = False
+               End Sub)
+    End Sub
+
 End Class

@@ -28,6 +28,21 @@ Public Class DefaultFileTests
     End Sub
 
     <Fact>
+    Public Sub Default_response_time_is_within_its_range()
+        Ui.Run(Sub()
+                   Ui.configure_offline(0)
+                   MVConfig.LoadDefaultsToolStripMenuItem.PerformClick()
+                   Dim box = MVConfig.txtMBSResponseTime
+                   Assert.Equal("500.0", box.Text)
+                   ' Its last digit typed again keeps it.
+                   box.Select(4, 1)
+                   StandInMeter.invoke(MVConfig, "txtMBSResponseTime_KeyPress", New KeyPressEventArgs("0"c))
+                   Assert.Equal("500.0", box.Text)
+                   MVConfig.Visible = False
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Default_file_of_another_type_is_refused()
         Ui.Run(Sub()
                    Dim shipped = IO.File.ReadAllBytes(default_file(1))

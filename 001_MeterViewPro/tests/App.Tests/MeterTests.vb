@@ -57,12 +57,38 @@ Public Class MeterTests
                    configure_online()
                    Dim filter = Ui.data_index("FilterValue")
                    ActiveData2(filter).StrValue = "42"
+                   ' Relay 4's channel choice goes out through the composite entries.
+                   Dim multiSource = Ui.data_index("Relay Multi Source") + 3
+                   ActiveData2(multiSource).StrValue = "5"
                    Ui.click(MVConfig.butSendMeterData)
                    Assert.Equal("Send Complete", MVConfig.txtConfigStatus.Text)
                    ActiveData2(filter).StrValue = "7"
+                   ActiveData2(multiSource).StrValue = "0"
                    Ui.click(MVConfig.butGetMeterData)
                    Assert.Equal("Data loaded from meter", MVConfig.txtConfigStatus.Text)
                    Assert.Equal("42", ActiveData2(filter).StrValue)
+                   Assert.Equal("5", ActiveData2(multiSource).StrValue)
+                   MVConfig.Visible = False
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Analog_output_points_may_not_hold_the_same_value()
+        Ui.Run(Sub()
+                   configure_online()
+                   ' 4.5 mA at output 1 beside 4.000 mA at output 2 is no clash.
+                   ActiveData2(Ui.data_index("AoutOutput_2")).StrValue = "4000"
+                   MVConfig.txtAoutOutput_1.Text = "4.5"
+                   StandInMeter.invoke(MVConfig, "txtAoutOutput_1_Leave", EventArgs.Empty)
+                   Assert.Equal("4500", ActiveData2(Ui.data_index("AoutOutput_1")).StrValue)
+                   ' A clash on channel 3 puts its own last value back.
+                   ActiveData2(Ui.data_index("CH3 AoutOutput_2")).StrValue = "20000"
+                   MVConfig.txtCH3AoutOutput_1.Text = "6"
+                   StandInMeter.invoke(MVConfig, "txtCH3AoutOutput_1_Leave", EventArgs.Empty)
+                   MVConfig.txtCH3AoutOutput_1.Text = "20"
+                   StandInMeter.invoke(MVConfig, "txtCH3AoutOutput_1_Leave", EventArgs.Empty)
+                   Assert.Equal("Aout Scale error", MVConfig.txtConfigStatus.Text)
+                   Assert.Equal("6.000", MVConfig.txtCH3AoutOutput_1.Text)
                    MVConfig.Visible = False
                End Sub)
     End Sub
@@ -131,12 +157,48 @@ Public Class MeterTests
                    Assert.False(IO.File.Exists(logFile))
                    MVMonitor.butMMLogPause.PerformClick()
                    Assert.Equal("Idle", MVMonitor.lblLogStatus.Text)
-                   ' Stop Scan: the next tick shows "Stop" and asks nothing; then to Configure.
+                   ' Stop Scan: the next tick shows "Stop" and asks nothing; then to Configure,
+                   ' which shows every channel's display decimal point as polled.
                    MVMonitor.StopScanToolStripMenuItem.PerformClick()
                    Assert.True(Ui.wait_for(Function() MVMonitor.lblScanTime.Text = "Stop", 20000))
                    MVMonitor.StartScanToolStripMenuItem.PerformClick()
+                   set_cbo_index(BuildPanels.cboDispDP(2), 5)
+                   set_cbo_index(BuildPanels.cboDispDP(17), 5)
                    MVMonitor.ToolStripMenuItem3.PerformClick()
                    Assert.True(Ui.wait_for(Function() MVConfig.Visible, 20000))
+                   Assert.False(MVMonitor.Visible)
+                   Assert.Equal(CInt(ActiveData2(Ui.data_index("PV DispDP") + 2).StrValue), BuildPanels.cboDispDP(2).SelectedIndex)
+                   Assert.Equal(CInt(ActiveData2(Ui.data_index("Math DispDP") + 1).StrValue), BuildPanels.cboDispDP(17).SelectedIndex)
+                   MVConfig.Visible = False
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Configure_clicked_during_a_failing_poll_is_carried_out()
+        Ui.Run(Sub()
+                   MVConfig.Visible = False
+                   set_cbo_index(MVStartup.cboMeterType, 0)
+                   MVStartupState.SerPort = StandInMeter.Port
+                   MVStartupState.MeterAddr = 246
+                   reopen_port()
+                   Ui.click(MVStartup.cmdMonitor)
+                   Assert.True(MVMonitor.Visible)
+                   ' The meter stops answering; Configure is clicked while a poll waits for it.
+                   CurrentMeterAddr = 17
+                   Dim clicker As New Windows.Forms.Timer With {.Interval = 20}
+                   AddHandler clicker.Tick, Sub()
+                                                If MVMonitor.UpdateBusy Then
+                                                    clicker.Stop()
+                                                    MVMonitor.ToolStripMenuItem3.PerformClick()
+                                                End If
+                                            End Sub
+                   clicker.Start()
+                   Try
+                       Assert.True(Ui.wait_for(Function() MVConfig.Visible, 30000))
+                   Finally
+                       clicker.Stop()
+                       CurrentMeterAddr = 246
+                   End Try
                    Assert.False(MVMonitor.Visible)
                    MVConfig.Visible = False
                End Sub)
@@ -282,6 +344,31 @@ Public Class MeterTests
                        MVStartupState.MeterAddr = 246
                        reopen_port()
                    End Try
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Monitor_goes_on_when_the_meter_line_comes_back()
+        meter.start_meter("/dev/ttyUSB_COM_GONE", "")
+        Ui.Run(Sub()
+                   MVConfig.Visible = False
+                   set_cbo_index(MVStartup.cboMeterType, 0)
+                   MVStartupState.SerPort = "/dev/ttyUSB_COM_GONE"
+                   MVStartupState.MeterAddr = 246
+                   reopen_port()
+                   Ui.click(MVStartup.cmdMonitor)
+                   Assert.True(MVMonitor.Visible)
+                   ' The line goes away under the open port, as an unplugged adapter does.
+                   meter.stop_meter("/dev/ttyUSB_COM_GONE")
+                   Assert.True(Ui.wait_for(Function() MVMonitor.lblScanTime.Text = "Disconnected", 30000))
+                   frmActStat.action_stat_close()
+                   meter.start_meter("/dev/ttyUSB_COM_GONE", "")
+                   Assert.True(Ui.wait_for(Function() MVMonitor.lblScanTime.Text <> "Disconnected", 30000))
+                   MVMonitor.ToolStripMenuItem3.PerformClick()
+                   Assert.True(Ui.wait_for(Function() MVConfig.Visible, 20000))
+                   MVStartupState.SerPort = StandInMeter.Port
+                   reopen_port()
+                   MVConfig.Visible = False
                End Sub)
     End Sub
 

@@ -34,6 +34,16 @@ Public Class StandInMeter
         If Not If(meter.StandardOutput.ReadLine(), "").StartsWith("meter") Then Throw New InvalidOperationException("The stand-in meter did not start on " & portName)
     End Sub
 
+    ''' <summary>
+    ''' Ends the stand-in meter on that port, as an unplugged line does.
+    ''' </summary>
+    Public Sub stop_meter(ByVal portName As String)
+        Dim gone = meters.Last(Function(m) m.StartInfo.Arguments.Contains(" --port " & portName & " "))
+        gone.Kill()
+        gone.WaitForExit()
+        meters.Remove(gone)
+    End Sub
+
     Public Shared Sub invoke(ByVal target As Object, ByVal handler As String, ByVal e As EventArgs)
         target.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(target, New Object() {Nothing, e})
     End Sub
