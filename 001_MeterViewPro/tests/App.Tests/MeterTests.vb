@@ -31,6 +31,18 @@ Public Class MeterTests
         Assert.True(MeterConnected)
     End Sub
 
+    ''' <summary>
+    ''' Monitor with the meter on that port, as the start-up form's button does.
+    ''' </summary>
+    Private Shared Sub monitor_online(ByVal port As String)
+        set_cbo_index(MVStartup.cboMeterType, 0)
+        MVStartupState.SerPort = port
+        MVStartupState.MeterAddr = 246
+        reopen_port()
+        Ui.click(MVStartup.cmdMonitor)
+        Assert.True(MVMonitor.Visible)
+    End Sub
+
     <Fact>
     Public Sub Meter_type_is_identified()
         Ui.Run(Sub()
@@ -125,15 +137,10 @@ Public Class MeterTests
     <Fact>
     Public Sub Monitor_poll_shows_values_break_disable_and_relays_and_logs_them()
         Ui.Run(Sub()
-                   set_cbo_index(MVStartup.cboMeterType, 0)
-                   MVStartupState.SerPort = StandInMeter.Port
-                   MVStartupState.MeterAddr = 246
-                   reopen_port()
                    MVStartupState.LastLogFile = "USE_DEFAULT"
                    Dim logFile = Ui.StartupFile("Data Log/Panel Meter Config Log " & Format(Now.Date, "MMddyy") & ".csv")
                    IO.File.Delete(logFile)
-                   Ui.click(MVStartup.cmdMonitor)
-                   Assert.True(MVMonitor.Visible)
+                   monitor_online(StandInMeter.Port)
                    Assert.True(Ui.wait_for(Function() IsNumeric(BuildPanels.txtDisplayData(0).Text), 20000))
                    ' The stand-in holds PV 15 in break and PV 16 disabled; relay 8 follows PV 8
                    ' (70 to 90), relay 1 follows PV 1 (10 at most 30).
@@ -177,12 +184,7 @@ Public Class MeterTests
     Public Sub Configure_clicked_during_a_failing_poll_is_carried_out()
         Ui.Run(Sub()
                    MVConfig.Visible = False
-                   set_cbo_index(MVStartup.cboMeterType, 0)
-                   MVStartupState.SerPort = StandInMeter.Port
-                   MVStartupState.MeterAddr = 246
-                   reopen_port()
-                   Ui.click(MVStartup.cmdMonitor)
-                   Assert.True(MVMonitor.Visible)
+                   monitor_online(StandInMeter.Port)
                    ' The meter stops answering; Configure is clicked while a poll waits for it.
                    CurrentMeterAddr = 17
                    Dim clicker As New Windows.Forms.Timer With {.Interval = 20}
@@ -352,12 +354,7 @@ Public Class MeterTests
         meter.start_meter("/dev/ttyUSB_COM_GONE", "")
         Ui.Run(Sub()
                    MVConfig.Visible = False
-                   set_cbo_index(MVStartup.cboMeterType, 0)
-                   MVStartupState.SerPort = "/dev/ttyUSB_COM_GONE"
-                   MVStartupState.MeterAddr = 246
-                   reopen_port()
-                   Ui.click(MVStartup.cmdMonitor)
-                   Assert.True(MVMonitor.Visible)
+                   monitor_online("/dev/ttyUSB_COM_GONE")
                    ' The line goes away under the open port, as an unplugged adapter does.
                    meter.stop_meter("/dev/ttyUSB_COM_GONE")
                    Assert.True(Ui.wait_for(Function() MVMonitor.lblScanTime.Text = "Disconnected", 30000))
