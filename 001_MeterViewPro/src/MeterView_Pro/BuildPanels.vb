@@ -2129,8 +2129,8 @@ Module BuildPanels
             row = row + 1
         Loop Until row > 3
 
-        ' The fourth function key is hidden and disabled unless Meter_Options(2) is set.
-        If Meter_Options(2) = False Then 'also the Main menu. asb.png may need modification
+        ' The fourth function key is hidden and disabled unless Meter_Options(METER_OP_F4) is set.
+        If Meter_Options(METER_OP_F4) = False Then 'also the Main menu. asb.png may need modification
             lblFKey(3).Visible = False
             cboFKey(3).Visible = False
             cboFKey(3).Enabled = False

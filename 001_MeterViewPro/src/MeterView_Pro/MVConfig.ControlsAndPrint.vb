@@ -180,13 +180,13 @@ Partial Public Class MVConfig
         frmActStat.action_status("Checking Passwords", 100)
         Do
             ' The five entries are read starting at PassWord1. The loop only ends on "Ok", or when
-            ' close_retry sets ErrorAction to 1. Any other result retries with no limit.
+            ' close_retry sets ErrorAction to EA_CLOSE. Any other result retries with no limit.
             rslt = MVStartup.get_block_data(5, "PassWord1")
             If rslt = "Ok" Then
                 Exit Do
             End If
             frmActStat.close_retry(rslt)
-            If ErrorAction = 1 Then
+            If ErrorAction = ERROR_ACTION.EA_CLOSE Then
                 Exit Sub
             End If
         Loop
@@ -223,7 +223,7 @@ Partial Public Class MVConfig
                 Exit Do
             End If
             frmActStat.close_retry(rslt)
-            If ErrorAction = 1 Then
+            If ErrorAction = ERROR_ACTION.EA_CLOSE Then
                 Exit Sub
             End If
         Loop
@@ -250,7 +250,7 @@ Partial Public Class MVConfig
                 Exit Do
             End If
             frmActStat.close_retry(rslt)
-            If ErrorAction = 1 Then
+            If ErrorAction = ERROR_ACTION.EA_CLOSE Then
                 Exit Sub
             End If
         Loop
@@ -284,7 +284,7 @@ Partial Public Class MVConfig
                 Exit Do
             End If
             frmActStat.close_retry(rslt)
-            If ErrorAction = 1 Then
+            If ErrorAction = ERROR_ACTION.EA_CLOSE Then
                 Exit Sub
             End If
         Loop
@@ -298,7 +298,7 @@ Partial Public Class MVConfig
                 Exit Do
             End If
             frmActStat.close_retry(rslt)
-            If ErrorAction = 1 Then
+            If ErrorAction = ERROR_ACTION.EA_CLOSE Then
                 Exit Sub
             End If
         Loop

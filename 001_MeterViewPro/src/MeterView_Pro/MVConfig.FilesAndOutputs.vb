@@ -26,7 +26,7 @@ Partial Public Class MVConfig
         txtConfigStatus.Text = "Checking Passwords"
         frmActStat.action_status("Checking Passwords", 100)
 
-' This loop repeats the block read until it succeeds or close_retry sets ErrorAction to 1. It
+' This loop repeats the block read until it succeeds or close_retry sets ErrorAction to EA_CLOSE. It
 ' returns 0 if the port test fails or the user gives up, 1 if the read works and no password is
 ' set, and 2 if any of the three registers starting at PassWord1 is not "0".
 Retry:
@@ -47,7 +47,7 @@ Retry:
 
         Else
             frmActStat.close_retry(PW)
-            If (ErrorAction = 1) Then Exit Function
+            If (ErrorAction = ERROR_ACTION.EA_CLOSE) Then Exit Function
             GoTo Retry
         End If
 

@@ -323,7 +323,7 @@ Partial Public Class MVConfig         '(Main Config form)
                 RV = MVStartup.get_meter_all()
                 If RV = "Ok" Then Exit Do
                 frmActStat.close_retry(RV)
-                If ErrorAction = 1 Then Exit Sub
+                If ErrorAction = ERROR_ACTION.EA_CLOSE Then Exit Sub
             Loop
 
             frmActStat.action_status("Loading meter data  -  Complete", 100)
@@ -394,7 +394,7 @@ Partial Public Class MVConfig         '(Main Config form)
             RV = MVStartup.get_block_data(5, "PassWord1")
             If RV = "Ok" Then Exit Do
             frmActStat.close_retry(RV)
-            If ErrorAction = 1 Then Exit Sub
+            If ErrorAction = ERROR_ACTION.EA_CLOSE Then Exit Sub
         Loop
 
         i = get_data_array_index("PassWord1")
@@ -422,7 +422,7 @@ Partial Public Class MVConfig         '(Main Config form)
             RV = MVStartup.send_meter_all()
             If RV = "Ok" Then Exit Do
             frmActStat.close_retry(RV)
-            If ErrorAction = 1 Then Exit Sub
+            If ErrorAction = ERROR_ACTION.EA_CLOSE Then Exit Sub
         Loop
 
         frmActStat.action_status("Sending meter data  -  Complete", 100)

@@ -609,7 +609,7 @@ EndWrite:
                 relays = 0
             ElseIf PrintList(i).Contains("KEY_PV") Then
                 ' relays records the current section. 5, 6 and 7 are analog output channels 1 to
-                ' 3, whose entries are dropped at 578 when Meter_Options(1), (8) or (16) is off.
+                ' 3, whose entries are dropped at 578 when Meter_Options(METER_OP_AOUT), (8) or (16) is off.
                 ' The other values are not tested in this method.
                 relays = 1
                 FirstOpen = False
@@ -644,21 +644,21 @@ EndWrite:
             ElseIf PrintList(i) = "KEY_AOUT_1" Then
                 relays = 5
                 FirstOpen = False
-                If Meter_Options(1) Then
+                If Meter_Options(METER_OP_AOUT) Then
                     PrintStr = PrintStr & vbCrLf & "Channel 1 Analog Output" & vbCrLf
                 End If
                 ScanDataReady = True
             ElseIf PrintList(i) = "KEY_AOUT_2" Then
                 relays = 6
                 FirstOpen = False
-                If Meter_Options(8) Then
+                If Meter_Options(METER_OP_AOUT_CH2) Then
                     PrintStr = PrintStr & vbCrLf & "Channel 2 Analog Output" & vbCrLf
                 End If
                 ScanDataReady = True
             ElseIf PrintList(i) = "KEY_AOUT_3" Then
                 relays = 7
                 FirstOpen = False
-                If Meter_Options(16) Then
+                If Meter_Options(METER_OP_AOUT_CH3) Then
                     PrintStr = PrintStr & vbCrLf & "Channel 3 Analog Output" & vbCrLf
                 End If
                 ScanDataReady = True
@@ -681,11 +681,11 @@ EndWrite:
                     ' there is nothing to show.
                     Send = False
                     kyw = get_value_in_name(Data)
-                    If (relays = 5) And Not (Meter_Options(1)) Then
+                    If (relays = 5) And Not (Meter_Options(METER_OP_AOUT)) Then
                         Send = True
-                    ElseIf (relays = 6) And Not (Meter_Options(8)) Then
+                    ElseIf (relays = 6) And Not (Meter_Options(METER_OP_AOUT_CH2)) Then
                         Send = True
-                    ElseIf (relays = 7) And Not (Meter_Options(16)) Then
+                    ElseIf (relays = 7) And Not (Meter_Options(METER_OP_AOUT_CH3)) Then
                         Send = True
                     ElseIf (FirstOpen) Then
                         Send = True
@@ -956,9 +956,9 @@ EndWrite:
                         ElseIf InStr(ActiveTemplate2(GFrame).Name, "Array F") Then
                             EBoxSelectIndex = get_value_in_name(Data)
                             ' k runs from 0 to LineLength, so 3 keys print by default and 4 when
-                            ' Meter_Options(2) is set. The third key starts a new line.
+                            ' Meter_Options(METER_OP_F4) is set. The third key starts a new line.
                             LineLength = 2 'only 3 values to print: scan group, load group and power fail group, default
-                            If (Meter_Options(2)) Then
+                            If (Meter_Options(METER_OP_F4)) Then
                                 LineLength = 3
                             End If
 

@@ -175,7 +175,7 @@ Public Class MVStartup
             ActiveData2(locIndex).StrValue = CStr(CPUIO_DEFAULT)
             RelayCount = CPUIO_DEFAULT \ 16
             DigIOCount = CPUIO_DEFAULT Mod 16
-            RegMapRev = 64
+            RegMapRev = RM.RM_40
             vrt = CHK_MTYPE.NOT_CONNECTED
         Else
             MVConfig.butGetMeterData.Enabled = True
@@ -188,12 +188,12 @@ Public Class MVStartup
         End If
         If vrt <> CHK_MTYPE.NOT_CONNECTED Then
             ' Retries the full read until it returns "Ok". close_retry shows the error text, and
-            ' ErrorAction = 1 means the user gave up.
+            ' ErrorAction = ERROR_ACTION.EA_CLOSE means the user gave up.
             Do
                 locStr = get_meter_all()
                 If locStr = "Ok" Then Exit Do
                 frmActStat.close_retry(locStr)
-                If ErrorAction = 1 Then
+                If ErrorAction = ERROR_ACTION.EA_CLOSE Then
                     Exit Sub
                 End If
             Loop
@@ -322,7 +322,7 @@ Public Class MVStartup
             locStatus = get_meter_all()
             If locStatus = "Ok" Then Exit Do
             frmActStat.close_retry(locStatus)
-            If ErrorAction = 1 Then
+            If ErrorAction = ERROR_ACTION.EA_CLOSE Then
                 Exit Sub
             End If
         Loop
@@ -368,7 +368,7 @@ Public Class MVStartup
 
         SerialSupport.CommError = 0
 
-        RegMapRev = 64
+        RegMapRev = RM.RM_40
         ' Only one attempt is made, unless MVPFactDefsCmd is set and GPDelay is nonzero. In that
         ' case the error state is cleared and the request repeats until it succeeds.
         Do

@@ -103,7 +103,7 @@ Partial Module MVUtilities
                 ' A value above 24000, or a missing meter option, resets the data to the template
                 ' default. The field then shows "Ignore" and is disabled. Otherwise it shows the
                 ' value and checks the break box.
-                If CInt(ActiveData2(placeIndex).StrValue) > 24000 Or Not Meter_Options(1) Then
+                If CInt(ActiveData2(placeIndex).StrValue) > 24000 Or Not Meter_Options(METER_OP_AOUT) Then
                     ActiveData2(placeIndex).StrValue = ActiveTemplate2(frameIndex).DefaultValue
                     ActiveTemplate2(frameIndex).DispObj.Text = "Ignore"
                     ActiveTemplate2(frameIndex).DispObj.Enabled = False
@@ -115,7 +115,7 @@ Partial Module MVUtilities
                     MVConfig.chkBreak.Checked = True
                 End If
             ElseIf .Name = "CH2 AoutBreak" Then
-                If CInt(ActiveData2(placeIndex).StrValue) > 24000 Or Not Meter_Options(8) Then
+                If CInt(ActiveData2(placeIndex).StrValue) > 24000 Or Not Meter_Options(METER_OP_AOUT_CH2) Then
                     ActiveData2(placeIndex).StrValue = ActiveTemplate2(frameIndex).DefaultValue
                     ActiveTemplate2(frameIndex).DispObj.Text = "Ignore"
                     ActiveTemplate2(frameIndex).DispObj.Enabled = False
@@ -127,7 +127,7 @@ Partial Module MVUtilities
                     MVConfig.chkCH2Break.Checked = True
                 End If
             ElseIf .Name = "CH3 AoutBreak" Then
-                If CInt(ActiveData2(placeIndex).StrValue) > 24000 Or Not Meter_Options(16) Then
+                If CInt(ActiveData2(placeIndex).StrValue) > 24000 Or Not Meter_Options(METER_OP_AOUT_CH3) Then
                     ActiveData2(placeIndex).StrValue = ActiveTemplate2(frameIndex).DefaultValue
                     ActiveTemplate2(frameIndex).DispObj.Text = "Ignore"
                     ActiveTemplate2(frameIndex).DispObj.Enabled = False

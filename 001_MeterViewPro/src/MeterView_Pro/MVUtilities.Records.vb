@@ -152,9 +152,9 @@ Partial Module MVUtilities
         My.Forms.MVConfig.lblSetup2.Text = My.Forms.MVStartup.cboMeterType.Text & " Setup 2"
         My.Forms.MVConfig.lblAdvSetup1.Text = My.Forms.MVStartup.cboMeterType.Text & " Advanced Features"
         My.Forms.MVConfig.lblAdvSetup2.Text = My.Forms.MVStartup.cboMeterType.Text & " User Input"
-        If MVUtilities_2.Meter_Options(2) Then
+        If MVUtilities_2.Meter_Options(METER_OP_F4) Then
             ' The function-key panel is sized as a fraction of the user menu panel, and is taller
-            ' when Meter_Options(2) is set.
+            ' when Meter_Options(METER_OP_F4) is set.
             My.Forms.MVConfig.panFuncKey.Height = 0.4835443037974684 * My.Forms.MVConfig.panUserMenu.Height
         Else
             My.Forms.MVConfig.panFuncKey.Height = 0.379746835443038 * My.Forms.MVConfig.panUserMenu.Height

@@ -674,19 +674,19 @@ Public Class SerialSupport
             'Check for the following simulatio cases
             If (BlockStartReg = &H36) And (ActiveData2(j).StrValue = "0") Then
                 SendStatus = SEND_STATUS.SS_RESP_COMPLETE
-            ElseIf ((BlockStartReg = 402) Or (BlockStartReg = 408) Or (BlockStartReg = 412)) And (Not Meter_Options(1)) Then
+            ElseIf ((BlockStartReg = 402) Or (BlockStartReg = 408) Or (BlockStartReg = 412)) And (Not Meter_Options(METER_OP_AOUT)) Then
                 SendStatus = SEND_STATUS.SS_RESP_COMPLETE
-            ElseIf ((BlockStartReg = 422) Or (BlockStartReg = 426) Or (BlockStartReg = 430)) And (Not Meter_Options(8)) Then
+            ElseIf ((BlockStartReg = 422) Or (BlockStartReg = 426) Or (BlockStartReg = 430)) And (Not Meter_Options(METER_OP_AOUT_CH2)) Then
                 SendStatus = SEND_STATUS.SS_RESP_COMPLETE
-            ElseIf ((BlockStartReg = 423) Or (BlockStartReg = 432) Or (BlockStartReg = 436)) And (Not Meter_Options(16)) Then
+            ElseIf ((BlockStartReg = 423) Or (BlockStartReg = 432) Or (BlockStartReg = 436)) And (Not Meter_Options(METER_OP_AOUT_CH3)) Then
                 SendStatus = SEND_STATUS.SS_RESP_COMPLETE
             Else
                 If BlockStartReg = &HC9 Then 'To support backward comp look at RegMapRev for Batch IDs
-                    If (RegMapRev And 64) = 0 Then 'If no BID then use input regs that do not have BID
+                    If (RegMapRev And RM.RM_40) = 0 Then 'If no BID then use input regs that do not have BID
                         BlockStartReg = 152
                     End If
                 ElseIf BlockStartReg = &HCD Then
-                    If (RegMapRev And 64) = 0 Then 'If no BID then use input regs that do not have BID
+                    If (RegMapRev And RM.RM_40) = 0 Then 'If no BID then use input regs that do not have BID
                         BlockStartReg = 155
                     End If
                 End If
@@ -720,19 +720,19 @@ Public Class SerialSupport
             j = get_data_array_index("ManualState")
             If (BlockStartReg = &H36) And (ActiveData2(j).StrValue = "0") Then
                 SendStatus = SEND_STATUS.SS_RESP_COMPLETE
-            ElseIf ((BlockStartReg = 402) Or (BlockStartReg = 408) Or (BlockStartReg = 412)) And (Not Meter_Options(1)) Then
+            ElseIf ((BlockStartReg = 402) Or (BlockStartReg = 408) Or (BlockStartReg = 412)) And (Not Meter_Options(METER_OP_AOUT)) Then
                 SendStatus = SEND_STATUS.SS_RESP_COMPLETE
-            ElseIf ((BlockStartReg = 422) Or (BlockStartReg = 426) Or (BlockStartReg = 430)) And (Not Meter_Options(8)) Then
+            ElseIf ((BlockStartReg = 422) Or (BlockStartReg = 426) Or (BlockStartReg = 430)) And (Not Meter_Options(METER_OP_AOUT_CH2)) Then
                 SendStatus = SEND_STATUS.SS_RESP_COMPLETE
-            ElseIf ((BlockStartReg = 423) Or (BlockStartReg = 432) Or (BlockStartReg = 436)) And (Not Meter_Options(16)) Then
+            ElseIf ((BlockStartReg = 423) Or (BlockStartReg = 432) Or (BlockStartReg = 436)) And (Not Meter_Options(METER_OP_AOUT_CH3)) Then
                 SendStatus = SEND_STATUS.SS_RESP_COMPLETE
             Else
                 If BlockStartReg = &HC9 Then 'To support backward comp look at RegMapRev for Batch IDs
-                    If (RegMapRev And 64) = 0 Then 'If no BID then use input regs that do not have BID
+                    If (RegMapRev And RM.RM_40) = 0 Then 'If no BID then use input regs that do not have BID
                         BlockStartReg = 152
                     End If
                 ElseIf BlockStartReg = &HCD Then
-                    If (RegMapRev And 64) = 0 Then 'If no BID then use input regs that do not have BID
+                    If (RegMapRev And RM.RM_40) = 0 Then 'If no BID then use input regs that do not have BID
                         BlockStartReg = 155
                     End If
                 End If
@@ -909,21 +909,21 @@ Public Class SerialSupport
                 SendStatus = SEND_STATUS.SS_ACK_COMPLETE
             ElseIf (BlockStartReg = 146) Or (BlockStartReg = 149) Then
                 SendStatus = SEND_STATUS.SS_ACK_COMPLETE
-            ElseIf ((BlockStartReg = 402) Or (BlockStartReg = 408) Or (BlockStartReg = 412)) And (Not Meter_Options(1)) Then
+            ElseIf ((BlockStartReg = 402) Or (BlockStartReg = 408) Or (BlockStartReg = 412)) And (Not Meter_Options(METER_OP_AOUT)) Then
                 SendStatus = SEND_STATUS.SS_ACK_COMPLETE
-            ElseIf ((BlockStartReg = 422) Or (BlockStartReg = 426) Or (BlockStartReg = 430)) And (Not Meter_Options(8)) Then
+            ElseIf ((BlockStartReg = 422) Or (BlockStartReg = 426) Or (BlockStartReg = 430)) And (Not Meter_Options(METER_OP_AOUT_CH2)) Then
                 SendStatus = SEND_STATUS.SS_ACK_COMPLETE
-            ElseIf ((BlockStartReg = 423) Or (BlockStartReg = 432) Or (BlockStartReg = 436)) And (Not Meter_Options(16)) Then
+            ElseIf ((BlockStartReg = 423) Or (BlockStartReg = 432) Or (BlockStartReg = 436)) And (Not Meter_Options(METER_OP_AOUT_CH3)) Then
                 SendStatus = SEND_STATUS.SS_ACK_COMPLETE
             ElseIf (BlockStartReg >= 337) And (BlockStartReg <= 371) And (MVUtilities.RelayCount < 8) Then
                 SendStatus = SEND_STATUS.SS_ACK_COMPLETE
             Else
                 If BlockStartReg = &HC9 Then 'To support backward comp look at RegMapRev for Batch IDs
-                    If (RegMapRev And 64) = 0 Then 'If no BID then use input regs that do not have BID
+                    If (RegMapRev And RM.RM_40) = 0 Then 'If no BID then use input regs that do not have BID
                         BlockStartReg = 152
                     End If
                 ElseIf BlockStartReg = &HCD Then
-                    If (RegMapRev And 64) = 0 Then 'If no BID then use input regs that do not have BID
+                    If (RegMapRev And RM.RM_40) = 0 Then 'If no BID then use input regs that do not have BID
                         BlockStartReg = 155
                     End If
                 End If
@@ -956,21 +956,21 @@ Public Class SerialSupport
                 SendStatus = SEND_STATUS.SS_ACK_COMPLETE
             ElseIf (BlockStartReg = 146) Or (BlockStartReg = 149) Then
                 SendStatus = SEND_STATUS.SS_ACK_COMPLETE
-            ElseIf ((BlockStartReg = 402) Or (BlockStartReg = 408) Or (BlockStartReg = 412)) And (Not Meter_Options(1)) Then
+            ElseIf ((BlockStartReg = 402) Or (BlockStartReg = 408) Or (BlockStartReg = 412)) And (Not Meter_Options(METER_OP_AOUT)) Then
                 SendStatus = SEND_STATUS.SS_ACK_COMPLETE
-            ElseIf ((BlockStartReg = 422) Or (BlockStartReg = 426) Or (BlockStartReg = 430)) And (Not Meter_Options(8)) Then
+            ElseIf ((BlockStartReg = 422) Or (BlockStartReg = 426) Or (BlockStartReg = 430)) And (Not Meter_Options(METER_OP_AOUT_CH2)) Then
                 SendStatus = SEND_STATUS.SS_ACK_COMPLETE
-            ElseIf ((BlockStartReg = 423) Or (BlockStartReg = 432) Or (BlockStartReg = 436)) And (Not Meter_Options(16)) Then
+            ElseIf ((BlockStartReg = 423) Or (BlockStartReg = 432) Or (BlockStartReg = 436)) And (Not Meter_Options(METER_OP_AOUT_CH3)) Then
                 SendStatus = SEND_STATUS.SS_ACK_COMPLETE
             ElseIf (BlockStartReg >= 337) And (BlockStartReg <= 371) And (MVUtilities.RelayCount < 8) Then
                 SendStatus = SEND_STATUS.SS_ACK_COMPLETE
             Else
                 If BlockStartReg = &HC9 Then 'To support backward comp look at RegMapRev for Batch IDs
-                    If (RegMapRev And 64) = 0 Then 'If no BID then use input regs that do not have BID
+                    If (RegMapRev And RM.RM_40) = 0 Then 'If no BID then use input regs that do not have BID
                         BlockStartReg = 152
                     End If
                 ElseIf BlockStartReg = &HCD Then
-                    If (RegMapRev And 64) = 0 Then 'If no BID then use input regs that do not have BID
+                    If (RegMapRev And RM.RM_40) = 0 Then 'If no BID then use input regs that do not have BID
                         BlockStartReg = 155
                     End If
                 End If
@@ -1476,7 +1476,7 @@ Public Class SerialSupport
 
             AnyMeterType = True 'This signals a send to any meter type will be allowed
 
-            ' Retries until Ok or until ErrorAction is 1; there is no other exit.
+            ' Retries until Ok or until ErrorAction is EA_CLOSE; there is no other exit.
             While True
                 Errsts = MVStartup.send_block_data(2, "Baud Rate")
                 If Errsts = "Ok" Then
@@ -1484,7 +1484,7 @@ Public Class SerialSupport
                 Else
                     frmActStat.close_retry(Errsts)
                 End If
-                If ErrorAction = 1 Then
+                If ErrorAction = ERROR_ACTION.EA_CLOSE Then
                     Exit While
                 End If
             End While
@@ -1498,7 +1498,7 @@ Public Class SerialSupport
                     Else
                         frmActStat.close_retry(Errsts)
                     End If
-                    If ErrorAction = 1 Then
+                    If ErrorAction = ERROR_ACTION.EA_CLOSE Then
                         Exit While
                     End If
                 End While

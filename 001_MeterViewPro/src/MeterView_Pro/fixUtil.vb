@@ -452,7 +452,7 @@ Module fixUtil
         Dim aout_pv_src As Byte
         Dim chanName As String
         ' channel 1
-        If (MVUtilities_2.Meter_Options(1)) Then
+        If (MVUtilities_2.Meter_Options(METER_OP_AOUT)) Then
             chanName = ""
             aout_pv_src = MVUtilities_2.get_AOut_source(chanName)
             If (aout_pv_src < 16) Then
@@ -471,7 +471,7 @@ Module fixUtil
         MVConfig.txtAoutBreak.Enabled = enabledFlag
 
         ' channel 2
-        If (MVUtilities_2.Meter_Options(8)) Then
+        If (MVUtilities_2.Meter_Options(METER_OP_AOUT_CH2)) Then
             chanName = "CH2"
             aout_pv_src = MVUtilities_2.get_AOut_source(chanName)
             If (aout_pv_src < 16) Then
@@ -490,7 +490,7 @@ Module fixUtil
         MVConfig.txtCH2AoutBreak.Enabled = enabledFlag
 
         ' channel 3
-        If (MVUtilities_2.Meter_Options(16)) Then
+        If (MVUtilities_2.Meter_Options(METER_OP_AOUT_CH3)) Then
             chanName = "CH3"
             aout_pv_src = MVUtilities_2.get_AOut_source(chanName)
             If (aout_pv_src < 16) Then
@@ -786,7 +786,7 @@ Module fixUtil
         Dim chanName As String
 
         ' fix channel 1 AOUT fields
-        If (MVUtilities_2.Meter_Options(1) = False) Then
+        If (MVUtilities_2.Meter_Options(METER_OP_AOUT) = False) Then
             chanName = "AoutDisplay_1"
             loc_dataIndex = MVUtilities.get_data_array_index(chanName)
             MVUtilities.ActiveData2(loc_dataIndex).StrValue = "0.0"
@@ -798,7 +798,7 @@ Module fixUtil
         End If
 
         ' fix channel 2 AOUT fields
-        If (MVUtilities_2.Meter_Options(8) = False) Then
+        If (MVUtilities_2.Meter_Options(METER_OP_AOUT_CH2) = False) Then
             chanName = "CH2 AoutDisplay_1"
             loc_dataIndex = MVUtilities.get_data_array_index(chanName)
             MVUtilities.ActiveData2(loc_dataIndex).StrValue = "0.0"
@@ -810,7 +810,7 @@ Module fixUtil
         End If
 
         ' fix channel 3 AOUT fields
-        If (MVUtilities_2.Meter_Options(16) = False) Then
+        If (MVUtilities_2.Meter_Options(METER_OP_AOUT_CH3) = False) Then
             chanName = "CH3 AoutDisplay_1"
             loc_dataIndex = MVUtilities.get_data_array_index(chanName)
             MVUtilities.ActiveData2(loc_dataIndex).StrValue = "0.0"
@@ -1232,7 +1232,7 @@ Module fixUtil
         maxValue = Math.Round(CSng(branchWise) * (10 ^ currentDP))
 
         ' check for AOUT scale error - show last valid entry if error
-        If Meter_Options(1) Then
+        If Meter_Options(METER_OP_AOUT) Then
             ' The two output points of an analog output may not hold the same value. On a match
             ' the box returns to the last accepted text, a status message starts, and the data
             ' entry keeps its old value.
@@ -1249,7 +1249,7 @@ Module fixUtil
             End If
         End If
 
-        If Meter_Options(8) Then
+        If Meter_Options(METER_OP_AOUT_CH2) Then
             If (dataIndex = get_data_array_index("CH2 AoutOutput_1")) And (MVUtilities.ActiveData2(dataIndex + 1).StrValue = maxValue) Then
                 tstControl.Text = LastCH2AoutO1
                 MVConfig.txtConfigStatus.Text = "Aout Scale error"
@@ -1264,7 +1264,7 @@ Module fixUtil
         End If
 
 
-        If Meter_Options(16) Then
+        If Meter_Options(METER_OP_AOUT_CH3) Then
             If (dataIndex = get_data_array_index("CH3 AoutOutput_1")) And (MVUtilities.ActiveData2(dataIndex + 1).StrValue = maxValue) Then
                 tstControl.Text = LastCH3AoutO1
                 MVConfig.txtConfigStatus.Text = "Aout Scale error"
@@ -1453,7 +1453,7 @@ Module fixUtil
         Next
 
         ' check CH2 for a match to update CH2AoutDisplay_1 or 2 field
-        If (Meter_Options(8)) Then
+        If (Meter_Options(METER_OP_AOUT_CH2)) Then
             channelName = "CH2"
             pvSource = get_AOut_source(channelName)
             If (pvSource = pvIndex) Then
@@ -1466,7 +1466,7 @@ Module fixUtil
             End If
         End If
         ' check CH3 for a match to update CH3AoutDisplay_1 or 2 field
-        If (Meter_Options(16)) Then
+        If (Meter_Options(METER_OP_AOUT_CH3)) Then
             channelName = "CH3"
             pvSource = get_AOut_source(channelName)
             If (pvSource = pvIndex) Then
@@ -1479,7 +1479,7 @@ Module fixUtil
         ' check Aout1 to update AoutDisplay_1 or 2 field
         'get the current selection
         dataIndex = MVConfig.cboAoutSource.SelectedIndex
-        If (Meter_Options(1)) Then
+        If (Meter_Options(METER_OP_AOUT)) Then
             channelName = ""
             pvSource = get_AOut_source(channelName)
             If (pvSource = pvIndex) Then
