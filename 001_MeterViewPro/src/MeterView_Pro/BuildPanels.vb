@@ -1356,8 +1356,8 @@ Module BuildPanels
         Dim SubPanHeight As Single
         Dim SubPanWidth As Single
         Dim panWidth As Single
-        Dim binx As Integer
         Dim biny As Integer
+        Dim binx As Integer
         Dim HeightScale As Single
         Dim WidthScale As Single
 
@@ -1530,8 +1530,8 @@ Module BuildPanels
             cboScanDataType(ch).Items.AddRange(New Object() {"Short", "Long", "Float"})
 
             row = row + 30
-            binx = 3
-            biny = 4
+            biny = 3
+            binx = 4
             ' Binary/BCD and Signed/Unsigned each sit in their own panel because radio buttons in
             ' one container exclude each other. Sharing panModbusData would allow only one of the
             ' four to be on.
@@ -1557,8 +1557,7 @@ Module BuildPanels
             radBinary(ch).AutoSize = False
             radBinary(ch).Height = 17 * SubPanHeight
             radBinary(ch).Width = 73 * SubPanWidth
-            ' biny supplies the x offset and binx the y offset.
-            radBinary(ch).Location = New Point(biny * SubPanWidth, binx * SubPanHeight)
+            radBinary(ch).Location = New Point(binx * SubPanWidth, biny * SubPanHeight)
             AddHandler radBinary(ch).Click, AddressOf radBinary_Click
             panBinBCD(ch).Controls.Add(radBinary(ch))
 
@@ -1570,7 +1569,7 @@ Module BuildPanels
             radBCD(ch).Tag = ch
             radBCD(ch).Height = 17 * SubPanHeight
             radBCD(ch).Width = 73 * SubPanWidth
-            radBCD(ch).Location = New Point((biny + 94) * SubPanWidth, binx * SubPanHeight)
+            radBCD(ch).Location = New Point((binx + 94) * SubPanWidth, biny * SubPanHeight)
             AddHandler radBCD(ch).Click, AddressOf radBCD_Click
             panBinBCD(ch).Controls.Add(radBCD(ch))
 
@@ -1594,7 +1593,7 @@ Module BuildPanels
             radSigned(ch).Tag = ch
             radSigned(ch).Height = 17 * SubPanHeight
             radSigned(ch).Width = 73 * SubPanWidth
-            radSigned(ch).Location = New Point(biny * SubPanWidth, binx * SubPanHeight)
+            radSigned(ch).Location = New Point(binx * SubPanWidth, biny * SubPanHeight)
             AddHandler radSigned(ch).Click, AddressOf radSigned_Click
             panSign(ch).Controls.Add(radSigned(ch))
 
@@ -1606,7 +1605,7 @@ Module BuildPanels
             radUnsigned(ch).Tag = ch
             radUnsigned(ch).Height = 17 * SubPanHeight
             radUnsigned(ch).Width = 73 * SubPanWidth
-            radUnsigned(ch).Location = New Point((biny + 94) * SubPanWidth, binx * SubPanHeight)
+            radUnsigned(ch).Location = New Point((binx + 94) * SubPanWidth, biny * SubPanHeight)
             AddHandler radUnsigned(ch).Click, AddressOf radUnsigned_Click
             panSign(ch).Controls.Add(radUnsigned(ch))
 

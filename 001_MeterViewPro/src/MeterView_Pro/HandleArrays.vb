@@ -989,9 +989,9 @@ Module HandleArrays
             MVConfig.txtGridDummy.Text = dgvScale(locI).CurrentCell.Value
 
             ' The first key after entering a cell replaces its content instead of appending to it.
-            If PriFisrtKey Then
+            If PriFirstKey Then
                 MVConfig.txtGridDummy.Text = ""
-                PriFisrtKey = False
+                PriFirstKey = False
             End If
 
             locC = chk_limits_2(MVConfig.txtGridDummy, ActiveData2(locC).Name, locK)
@@ -1006,7 +1006,7 @@ Module HandleArrays
     Public Sub dgvScale_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
         If NoControlFix Then Exit Sub
         ' Arms replace-on-first-key for the next keypress in this cell.
-        PriFisrtKey = True
+        PriFirstKey = True
     End Sub
 
     Public Sub dgvScale_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs)

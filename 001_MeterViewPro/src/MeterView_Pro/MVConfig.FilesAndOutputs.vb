@@ -166,7 +166,6 @@ Retry:
     End Sub
 
     Private Sub LoadDefaultsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadDefaultsToolStripMenuItem.Click
-        Dim ftemp_filename As String
 
         ' Moving focus to the logo fires Leave on any edit box that has focus, so its fix_DP runs
         ' before the register data is replaced.

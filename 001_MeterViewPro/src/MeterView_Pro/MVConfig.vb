@@ -16,7 +16,7 @@ Partial Public Class MVConfig         '(Main Config form)
         ' text and its RegMap bits overlap RegMapRev.
         For i = 0 To MaxDataRegisters
             DataIndex = get_data_frame_from_array_index(i) 'used in early firmware check
-            If ActiveTemplate2(DataIndex).TooTip <> "" And (RegMapRev And ActiveTemplate2(DataIndex).RegMap) <> 0 Then
+            If ActiveTemplate2(DataIndex).ToolTip <> "" And (RegMapRev And ActiveTemplate2(DataIndex).RegMap) <> 0 Then
                 StrName = ActiveData2(i).Name
                 If InStr(StrName, "Array R") <> 0 Then
                     ' The character after "Array R" is a 1-based relay number. For example, "3"
@@ -62,7 +62,7 @@ Partial Public Class MVConfig         '(Main Config form)
                     End If
                 Else
                     ' Any other item uses its template's own display control and tooltip text.
-                    ttpConfig.SetToolTip(ActiveTemplate2(DataIndex).DispObj, ActiveTemplate2(DataIndex).TooTip)
+                    ttpConfig.SetToolTip(ActiveTemplate2(DataIndex).DispObj, ActiveTemplate2(DataIndex).ToolTip)
                 End If
             End If
         Next i
@@ -383,7 +383,7 @@ Partial Public Class MVConfig         '(Main Config form)
         ' These are set before the password read. The flag and the request and byte counters apply
         ' to this send.
         SendDataPWFlag = 1
-        dngNumRequests = 0
+        dbgNumRequests = 0
         dbgBytesSent = 0
 
         txtConfigStatus.Text = "Checking Passwords"

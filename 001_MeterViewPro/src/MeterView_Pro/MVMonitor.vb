@@ -99,7 +99,6 @@ Partial Public Class MVMonitor
         Dim locActStatus As Integer
         Dim locDPIndex As Integer
         Dim x As Integer
-        Dim i As Integer
         Dim locPointer As Integer
         Dim locDPName As String
 
@@ -142,15 +141,12 @@ Partial Public Class MVMonitor
         Dim locDispFmt As Byte
         Dim locDPIndex As Integer
         Dim locPointer As Integer
-        Dim locRelayState As Integer
         Dim locStateIndex As Integer
         Dim x As Integer
         Dim locTimer As Integer
         Dim locDPName As String
         Dim locFractWhole() As String = New String(4) {}
         Dim locDspStr As String
-        Dim n As Integer
-        Dim rv As Integer
 
 
         ' Disabling and re-enabling restarts the countdown, so the next cycle is timed from the

@@ -24,7 +24,7 @@ Module MVMoveData
     ''' rows or a block breaks the format. Blocks already read stay loaded.
     ''' </summary>
     Public Sub excel_in()
-        Dim DemoID As String
+        Dim ExcelFile As String
         Dim CommentStr As String
         Dim MeasureStr As String
         Dim WrtString As String
@@ -82,21 +82,21 @@ Module MVMoveData
         End If
         'Select the spreadsheet file
         '****************************
-        MeterTypeStr = MeterTypeArray(MVStartup.cboMeterType.SelectedIndex).PrivLableName
+        MeterTypeStr = MeterTypeArray(MVStartup.cboMeterType.SelectedIndex).PrivLabelName
         CommentStr = ""
         ' The filter lists only files named "*{label}.ext", matching the name excel_out proposes
         ' when saving.
-        DemoID = "*{" & MeterTypeArray(MVStartup.cboMeterType.SelectedIndex).PrivLableName & "}." & ExcelExtension
+        ExcelFile = "*{" & MeterTypeArray(MVStartup.cboMeterType.SelectedIndex).PrivLabelName & "}." & ExcelExtension
         MVStartup.OpenFileDialog1.Title = "Read Excel Data File"
         MVStartup.OpenFileDialog1.InitialDirectory = Application.StartupPath & "\Meter Data"
         MVStartup.OpenFileDialog1.FilterIndex = 1
         MVStartup.OpenFileDialog1.RestoreDirectory = True
-        MVStartup.OpenFileDialog1.Filter = MeterTypeStr & "|" & DemoID
+        MVStartup.OpenFileDialog1.Filter = MeterTypeStr & "|" & ExcelFile
         MVStartup.OpenFileDialog1.FileName = ""
 
         If MVStartup.OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             MVStartupState.LastExcelFile = MVStartup.OpenFileDialog1.FileName
-            DemoID = MVStartup.OpenFileDialog1.FileName
+            ExcelFile = MVStartup.OpenFileDialog1.FileName
         Else
             ' Cancel also takes this path, since only OK proceeds.
             MVConfig.txtConfigStatus.Text = "Excel file dialog error"
@@ -330,7 +330,7 @@ EndRead:
         Dim MyRange As Excel.Range 'Create Excel Range Object
         Dim ExcelExtension As String
         Dim ExcelVer As String
-        Dim DemoID As String
+        Dim ExcelFile As String
         Dim DPea As Byte
         Dim DPef As Byte
         Dim RowIndex As Integer
@@ -483,8 +483,8 @@ EndRead:
         Next TrueScaleCount
         Dim MeterType As String
 
-        MeterType = MeterTypeArray(MVStartup.cboMeterType.SelectedIndex).PrivLableName 'translate meter type number to the tag name
-        DemoID = "{" & MeterTypeArray(MVStartup.cboMeterType.SelectedIndex).PrivLableName & "}." & ExcelExtension
+        MeterType = MeterTypeArray(MVStartup.cboMeterType.SelectedIndex).PrivLabelName 'translate meter type number to the tag name
+        ExcelFile = "{" & MeterTypeArray(MVStartup.cboMeterType.SelectedIndex).PrivLabelName & "}." & ExcelExtension
 
         'Write the worksheet to disk
         '===========================
@@ -496,18 +496,18 @@ EndRead:
         ' The proposed name "Filename {label}.ext" fits the "*{label}.ext" filter that excel_in
         ' uses.
         MVStartup.SaveFileDialog1.FileName = "Filename " & "{" & MeterType & "}." & ExcelExtension
-        MVStartup.SaveFileDialog1.Filter = MeterType & "|*" & DemoID
+        MVStartup.SaveFileDialog1.Filter = MeterType & "|*" & ExcelFile
 
 
         If MVStartup.SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-            DemoID = MVStartup.SaveFileDialog1.FileName
+            ExcelFile = MVStartup.SaveFileDialog1.FileName
         Else
             ' Cancel still passes through the cleanup below, so the unsaved workbook is closed and
             ' Excel quits.
             GoTo EndWrite
         End If
 
-        MVStartup.SaveFileDialog1.FileName = DemoID
+        MVStartup.SaveFileDialog1.FileName = ExcelFile
 
         Try
             WrkBook.SaveAs(MVStartup.SaveFileDialog1.FileName, , , , , , Excel.XlSaveAsAccessMode.xlNoChange)
@@ -557,7 +557,6 @@ EndWrite:
     Public Sub PrintConfig()
         Dim Data As Integer
         Dim GFrame As Integer
-        Dim kyw As Short
         Dim DataStr As String
         Dim CommentStr As String
         Dim LabelStr As String
@@ -571,7 +570,7 @@ EndWrite:
         Dim RegLabel As String
         Dim relays As Integer
         Dim num As Integer
-        Dim Send As Boolean
+        Dim Skip As Boolean
         Dim EBoxSelectIndex As Integer
         Dim k As Integer
 
@@ -677,20 +676,18 @@ EndWrite:
                         DataFrame = GFrame
                     End If
 
-                    ' Send True means the line is dropped, not sent. Branches below set it when
-                    ' there is nothing to show.
-                    Send = False
-                    kyw = get_value_in_name(Data)
+                    ' Branches below set Skip when there is nothing to show.
+                    Skip = False
                     If (relays = 5) And Not (Meter_Options(METER_OP_AOUT)) Then
-                        Send = True
+                        Skip = True
                     ElseIf (relays = 6) And Not (Meter_Options(METER_OP_AOUT_CH2)) Then
-                        Send = True
+                        Skip = True
                     ElseIf (relays = 7) And Not (Meter_Options(METER_OP_AOUT_CH3)) Then
-                        Send = True
+                        Skip = True
                     ElseIf (FirstOpen) Then
-                        Send = True
+                        Skip = True
                     End If
-                    If Send = True Then
+                    If Skip = True Then
                         Continue For 'Skip this option because the meter does not support it
                     End If
 
@@ -698,7 +695,6 @@ EndWrite:
                         CommentStr = vbCrLf
                     End If
                     DataStr = "" 'The varibles were not being inialiized
-                    kyw = get_value_in_name(Data)
                     If (ActiveTemplate2(GFrame).PrintSource = PRT_SRC.SCREEN_TEXT) Then
                         If ActiveTemplate2(GFrame).Name = "PV Enable" Then
                             If chkPVEnable(PVCnt).Checked Then
@@ -792,7 +788,7 @@ EndWrite:
                                     ' DataStr can only be empty here when no channel is checked,
                                     ' and the line is then dropped.
                                     If DataStr = "" Then
-                                        Send = True
+                                        Skip = True
                                     Else
                                         DataStr = "Channels " & DataStr
                                     End If
@@ -802,7 +798,7 @@ EndWrite:
                             If cboMathF2(PVCnt).Enabled Then
                                 DataStr = DataStr & cboMathF2(PVCnt).Text
                             Else
-                                Send = True 'Don't print this line
+                                Skip = True 'Don't print this line
                             End If
                         ElseIf ActiveTemplate2(GFrame).Name = "Math 2 Source" Then
                             num = 0
@@ -840,7 +836,7 @@ EndWrite:
                                     End If
                                 Next
                                 If DataStr = "" Then
-                                    Send = True
+                                    Skip = True
                                 Else
                                     DataStr = "Channels " & DataStr
                                 End If
@@ -863,25 +859,25 @@ EndWrite:
                             If cboFunction(PVCnt).SelectedIndex = 2 Then
                                 DataStr = DataStr & txtExponent(PVCnt).Text
                             Else
-                                Send = True
+                                Skip = True
                             End If
                         ElseIf ActiveTemplate2(GFrame).Name = "Diameter" Then
                             If cboFunction(PVCnt).SelectedIndex = 3 Then
                                 DataStr = DataStr & txtDiameter(PVCnt).Text
                             Else
-                                Send = True
+                                Skip = True
                             End If
                         ElseIf ActiveTemplate2(GFrame).Name = "Length" Then
                             If cboFunction(PVCnt).SelectedIndex = 3 Then
                                 DataStr = DataStr & txtLength(PVCnt).Text
                             Else
-                                Send = True
+                                Skip = True
                             End If
                         ElseIf ActiveTemplate2(GFrame).Name = "Inch cm" Then
                             If cboFunction(PVCnt).SelectedIndex = 3 Then
                                 DataStr = DataStr & chkInchCm(PVCnt).Text
                             Else
-                                Send = True
+                                Skip = True
                             End If
                         ElseIf ActiveTemplate2(GFrame).Name = "Scan AutoMan" Then
                             If MVConfig.radAutoScan.Checked Then
@@ -1030,7 +1026,7 @@ EndWrite:
                                 End If
                             Next
                         Else
-                            Send = True
+                            Skip = True
                         End If
                     Else
                         Select Case ActiveTemplate2(GFrame).DataFormat
@@ -1088,7 +1084,7 @@ EndWrite:
                                             DataStr = DataStr & txtOffDelay(EBoxSelectIndex).Text
                                         End If
                                     Else
-                                        Send = True
+                                        Skip = True
                                     End If
                                 ElseIf ActiveTemplate2(GFrame).Name = "PV DispDP" Then
                                     DataStr = DataStr & cboDispDP(PVCnt).SelectedIndex
@@ -1111,7 +1107,7 @@ EndWrite:
                                             DataStr = DataStr & txtSample(EBoxSelectIndex).Text
                                         End If
                                     Else
-                                        Send = True
+                                        Skip = True
                                     End If
                                 End If
                         End Select
@@ -1147,7 +1143,7 @@ EndWrite:
                     ' With AddCRLF set, CommentStr puts a blank line before the entry.
                     LineStr = CommentStr & LabelStr & vbTab & DataStr & RegLabel & vbCrLf
 
-                    If Not Send Then
+                    If Not Skip Then
                         PrintStr = PrintStr & LineStr
                     End If
                 End If

@@ -63,7 +63,7 @@ Partial Module MVUtilities
             .Minvalue = Min
             .DPPLaces = DPPlaces
             .RegMap = RegMap
-            .TooTip = ToolTip
+            .ToolTip = ToolTip
             .PrintLabel = PrintLabel
             .UnitsLabel = UnitsLabel
             .PrintGroup = PrintGroup
@@ -176,7 +176,7 @@ Partial Module MVUtilities
         Dim relay_index As Integer
         Dim relay_count As Integer
         Dim DispDP_index As Integer
-        Dim i, j, k As Integer
+        Dim k As Integer
 
         index = get_data_array_index("RelayCount")
         relay_count = CType(ActiveData2(index).StrValue, Integer)

@@ -462,7 +462,7 @@ Partial Module MVUtilities
         Dim Maxvalue As Single          ' Maximum register value
         Dim DPPLaces As Byte           ' Place counter for decimal      used with x.xf = 1,  t = 5, etc
         Dim RegMap As RM                ' determines fast write capability
-        Dim TooTip As String            ' tool tip to be displayed
+        Dim ToolTip As String            ' tool tip to be displayed
         Dim PrintLabel As String        ' normally defined in Name but used for prints, when name must somethimes be unique
         Dim UnitsLabel As String     ' Label next to register
         Dim PrintGroup As PG            ' used to screen out registers that don't apply for specific meter commands
@@ -488,7 +488,7 @@ Partial Module MVUtilities
 
     Public Structure METER_TYPES
         Dim PDCModel As String
-        Dim PrivLableName As String
+        Dim PrivLabelName As String
         Dim MeterSelIndex As Integer
         Dim MeterTypeMask As Integer
     End Structure

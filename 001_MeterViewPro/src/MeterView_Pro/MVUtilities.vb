@@ -56,7 +56,7 @@ Partial Module MVUtilities
     Public SendDataPWFlag, CurrentMeterAddr, LabelPresetIndex As Byte
     Public ErrorAction, WhichMonPW, MeterOption As Byte
 
-    Public dbgCount, dbgBytesSent, dngNumRequests As Integer
+    Public dbgCount, dbgBytesSent, dbgNumRequests As Integer
     Public dbgTickCount, dbgRecCount As Integer
 
     Public MeterTypeMask, IntSfwrRev As Integer
@@ -66,7 +66,7 @@ Partial Module MVUtilities
     Public NoControlFix As Boolean = False
     Public check_mon_PW As Boolean
     Public CommCheckisOpen, CommCheckfromMonitor As Boolean
-    Public PriFisrtKey, PV2FisrtKey, PriVFisrtKey, PV2VFisrtKey As Boolean
+    Public PriFirstKey, PV2FirstKey, PriVFirstKey, PV2VFirstKey As Boolean
 
     Public LastCH1AoutO1, LastCH1AoutO2 As String
     Public LastCH2AoutO1, LastCH2AoutO2 As String
@@ -271,11 +271,11 @@ Partial Module MVUtilities
             ' with mask &H4.
             MeterTypeArray(cIndex).PDCModel = TempModel(ModelNo - 30)
             MeterTypeArray(cIndex).MeterTypeMask = TempMask(ModelNo - 30)
-            MeterTypeArray(cIndex).PrivLableName = Mid(MVinfo(cIndex + startIdx), (EquPos + 1))
+            MeterTypeArray(cIndex).PrivLabelName = Mid(MVinfo(cIndex + startIdx), (EquPos + 1))
             MeterTypeArray(cIndex).MeterSelIndex = ModelNo
             ' Combo items are added in the same order as MeterTypeArray, so a combo index is also
             ' an index into MeterTypeArray.
-            MVStartup.cboMeterType.Items.Add(MeterTypeArray(cIndex).PrivLableName)
+            MVStartup.cboMeterType.Items.Add(MeterTypeArray(cIndex).PrivLabelName)
         Next
         RetnValue = get_info_entry("AppName", wrkStr)
         MVPAppName = wrkStr

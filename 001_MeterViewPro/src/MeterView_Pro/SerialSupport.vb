@@ -1194,7 +1194,7 @@ Public Class SerialSupport
 
         dbgBytesSent += DataCount * 2
 
-        dngNumRequests += 1
+        dbgNumRequests += 1
 
         If ((Cmd = WRITE_DATA6) Or (Cmd = WRITE_DATA10)) And (DataCount <> 0) Then
             For Reg_Input = 0 To ((DataCount * 2) - 1) Step 2

@@ -965,7 +965,6 @@ Module fixUtil
     ''' maximum and drops the key.
     ''' </summary>
     Public Function chk_limits_2(ByRef tstControl As Control, ByRef frameName As String, ByVal locChar As Byte) As Integer
-        Dim fixedPhase As Boolean
         Dim maxValue As Single
         Dim dataIndex As Integer
         Dim maxIndex As Integer
@@ -975,7 +974,6 @@ Module fixUtil
         Dim templateDP As Byte
         Dim regIndex As Byte
         Dim chopFlag As Boolean
-        fixedPhase = False
         chopFlag = False
         dataIndex = MVUtilities.get_data_array_index(frameName)
         regIndex = MVUtilities.get_value_in_name(dataIndex)
@@ -1153,15 +1151,13 @@ Module fixUtil
         Dim maxIndex As Integer ' max index for the text control
         Dim dataIndex As Integer ' data index of text control
         Dim regIndex As Byte
-        Dim fixedPhase As Boolean ' flag if a decimal point was added
-        Dim maxValue As String
+        Dim registerValue As String
         Dim minValue As Single
         Dim valLen As Integer
         Dim currentDP As Byte
         Dim templateDP As Byte
-        Dim branchWise As String
-        Dim maxChar As Single
-        fixedPhase = False
+        Dim workStr As String
+        Dim entryValue As Single
         ' get the maxLength of the control
         valLen = Len(tstControl.Text)
 
@@ -1169,25 +1165,25 @@ Module fixUtil
         regIndex = MVUtilities.get_value_in_name(dataIndex)
         maxIndex = MVUtilities.get_data_frame_from_array_index(dataIndex)
         If (dataIndex = MVUtilities.get_data_array_index("BypassValue")) Then
-            maxChar = 0.01
+            entryValue = 0.01
         End If
 
-        branchWise = tstControl.Text
+        workStr = tstControl.Text
         If (MVUtilities.ActiveData2(dataIndex).FeetInchForm <> 0) Then
-            branchWise = convert_feet_to_decimal(branchWise, dataIndex)
+            workStr = convert_feet_to_decimal(workStr, dataIndex)
         End If
-        If branchWise = "" Then
-            branchWise = MVUtilities.ActiveTemplate2(maxIndex).DefaultValue
-            If branchWise <> "" Then
+        If workStr = "" Then
+            workStr = MVUtilities.ActiveTemplate2(maxIndex).DefaultValue
+            If workStr <> "" Then
                 If MVUtilities.ActiveTemplate2(maxIndex).DPPLaces <= 5 Then
                     ' Defaults are held without a point, e.g. "500" with 2 places becomes 5.
-                    maxChar = CSng(branchWise) / (10 ^ MVUtilities.ActiveTemplate2(maxIndex).DPPLaces)
-                    branchWise = maxChar
+                    entryValue = CSng(workStr) / (10 ^ MVUtilities.ActiveTemplate2(maxIndex).DPPLaces)
+                    workStr = entryValue
                 End If
 
             End If
-        ElseIf ((branchWise = ".") Or (branchWise = "-")) Then
-            branchWise = "0"
+        ElseIf ((workStr = ".") Or (workStr = "-")) Then
+            workStr = "0"
         End If
         If MVUtilities.ActiveTemplate2(maxIndex).Name = "Modbus Slave Reg" Then
             ' These minima are the lowest address of each form in fix_slave_register, e.g. 40001
@@ -1213,7 +1209,7 @@ Module fixUtil
         End If
 
         ' convert the workstring to a single value
-        maxChar = str_to_single(branchWise, dataIndex)
+        entryValue = str_to_single(workStr, dataIndex)
         currentDP = get_DP_value(dataIndex)
         templateDP = MVUtilities.ActiveTemplate2(maxIndex).DPPLaces
         ' Template DP value 14 sets the minimum to 0.
@@ -1223,25 +1219,25 @@ Module fixUtil
             ' The minimum is scaled like the maximum in chk_limits_2, e.g. 100 with 2 places is 1.
             minValue = minValue / (10 ^ (currentDP))
         End If
-        If maxChar < minValue Then
-            maxChar = minValue
+        If entryValue < minValue Then
+            entryValue = minValue
         End If
 
-        branchWise = get_format_string(currentDP, maxChar)
+        workStr = get_format_string(currentDP, entryValue)
         ' update to handle scaling
-        maxValue = Math.Round(CSng(branchWise) * (10 ^ currentDP))
+        registerValue = Math.Round(CSng(workStr) * (10 ^ currentDP))
 
         ' check for AOUT scale error - show last valid entry if error
         If Meter_Options(METER_OP_AOUT) Then
             ' The two output points of an analog output may not hold the same value. On a match
             ' the box returns to the last accepted text, a status message starts, and the data
             ' entry keeps its old value.
-            If (dataIndex = get_data_array_index("AoutOutput_1")) And (MVUtilities.ActiveData2(dataIndex + 1).StrValue = maxValue) Then
+            If (dataIndex = get_data_array_index("AoutOutput_1")) And (MVUtilities.ActiveData2(dataIndex + 1).StrValue = registerValue) Then
                 tstControl.Text = LastCH1AoutO1
                 MVConfig.txtConfigStatus.Text = "Aout Scale error"
                 MVConfig.start_stat_TO(1500)
                 Return valLen
-            ElseIf (dataIndex = get_data_array_index("AoutOutput_2")) And (MVUtilities.ActiveData2(dataIndex - 1).StrValue = maxValue) Then
+            ElseIf (dataIndex = get_data_array_index("AoutOutput_2")) And (MVUtilities.ActiveData2(dataIndex - 1).StrValue = registerValue) Then
                 tstControl.Text = LastCH1AoutO2
                 MVConfig.txtConfigStatus.Text = "Aout Scale error"
                 MVConfig.start_stat_TO(1500)
@@ -1250,12 +1246,12 @@ Module fixUtil
         End If
 
         If Meter_Options(METER_OP_AOUT_CH2) Then
-            If (dataIndex = get_data_array_index("CH2 AoutOutput_1")) And (MVUtilities.ActiveData2(dataIndex + 1).StrValue = maxValue) Then
+            If (dataIndex = get_data_array_index("CH2 AoutOutput_1")) And (MVUtilities.ActiveData2(dataIndex + 1).StrValue = registerValue) Then
                 tstControl.Text = LastCH2AoutO1
                 MVConfig.txtConfigStatus.Text = "Aout Scale error"
                 MVConfig.start_stat_TO(1500)
                 Return valLen
-            ElseIf (dataIndex = get_data_array_index("CH2 AoutOutput_2")) And (MVUtilities.ActiveData2(dataIndex - 1).StrValue = maxValue) Then
+            ElseIf (dataIndex = get_data_array_index("CH2 AoutOutput_2")) And (MVUtilities.ActiveData2(dataIndex - 1).StrValue = registerValue) Then
                 tstControl.Text = LastCH2AoutO2
                 MVConfig.txtConfigStatus.Text = "Aout Scale error"
                 MVConfig.start_stat_TO(1500)
@@ -1265,12 +1261,12 @@ Module fixUtil
 
 
         If Meter_Options(METER_OP_AOUT_CH3) Then
-            If (dataIndex = get_data_array_index("CH3 AoutOutput_1")) And (MVUtilities.ActiveData2(dataIndex + 1).StrValue = maxValue) Then
+            If (dataIndex = get_data_array_index("CH3 AoutOutput_1")) And (MVUtilities.ActiveData2(dataIndex + 1).StrValue = registerValue) Then
                 tstControl.Text = LastCH3AoutO1
                 MVConfig.txtConfigStatus.Text = "Aout Scale error"
                 MVConfig.start_stat_TO(1500)
                 Return valLen
-            ElseIf (dataIndex = get_data_array_index("CH3 AoutOutput_2")) And (MVUtilities.ActiveData2(dataIndex - 1).StrValue = maxValue) Then
+            ElseIf (dataIndex = get_data_array_index("CH3 AoutOutput_2")) And (MVUtilities.ActiveData2(dataIndex - 1).StrValue = registerValue) Then
                 tstControl.Text = LastCH3AoutO2
                 MVConfig.txtConfigStatus.Text = "Aout Scale error"
                 MVConfig.start_stat_TO(1500)
@@ -1280,29 +1276,29 @@ Module fixUtil
 
 
         If (MVUtilities.ActiveData2(dataIndex).FeetInchForm <> 0) Then
-            tstControl.Text = convert_decimal_to_feet(branchWise, dataIndex)
+            tstControl.Text = convert_decimal_to_feet(workStr, dataIndex)
         Else
             ' Text is capped at 7 characters with a point and at 6 without. A point left last gets
             ' a "0", e.g. "123456.78" becomes "123456.0".
-            If InStr(branchWise, ".") Then
-                branchWise = Mid(branchWise, 1, 7)
-                If InStr(branchWise, ".") = 7 Then
-                    branchWise = branchWise & "0"
+            If InStr(workStr, ".") Then
+                workStr = Mid(workStr, 1, 7)
+                If InStr(workStr, ".") = 7 Then
+                    workStr = workStr & "0"
                 End If
 
             Else
-                branchWise = Mid(branchWise, 1, 6)
+                workStr = Mid(workStr, 1, 6)
             End If
-            tstControl.Text = branchWise
+            tstControl.Text = workStr
         End If
         valLen = Len(tstControl.Text)
         ' Float entries store the text; integer entries store the value times 10^DP, rounded to the
         ' register's whole number, e.g. 12.3 with 2 places stores 1230. Other formats are not written.
         Select Case (MVUtilities.ActiveData2(dataIndex).DataFormat)
             Case DATA_TYPES.DT_FLOAT
-                MVUtilities.ActiveData2(dataIndex).StrValue = branchWise
+                MVUtilities.ActiveData2(dataIndex).StrValue = workStr
             Case DATA_TYPES.DT_UINT, DATA_TYPES.DT_INT, DATA_TYPES.DT_BYTE, DATA_TYPES.DT_LONG
-                MVUtilities.ActiveData2(dataIndex).StrValue = Math.Round(CSng(branchWise) * (10 ^ (currentDP)))
+                MVUtilities.ActiveData2(dataIndex).StrValue = Math.Round(CSng(workStr) * (10 ^ (currentDP)))
 
         End Select
         Return valLen
@@ -1316,13 +1312,11 @@ Module fixUtil
     Public Function adjust_DP(ByRef tstControl As Control, ByVal locStr As String, ByVal lastDPValue As Byte) As Integer
         Dim maxIndex As Integer ' max index for the text control
         Dim dataIndex As Integer ' data index of text control
-        Dim fixedPhase As Boolean ' flag if a decimal point was added
         Dim valLen As Integer
         Dim workStr As String ' working string for decimal point check
         Dim currentDP As Byte
         Dim currentValue As Single
         Dim dpDelta As Integer
-        fixedPhase = False
         ' get the maxLength of the control
         valLen = Len(tstControl.Text)
 
