@@ -39,8 +39,7 @@ namespace ScanView.Twain32
             for (var i = 1; i < args.Length; i++)
             {
                 // Option names match case-insensitively; their values keep their case.
-                var arg = args[i].ToLowerInvariant();
-                switch (arg)
+                switch (args[i].ToLowerInvariant())
                 {
                     case "--source": request.Source = Next(); break;
                     case "--out": request.OutputPath = Next(); break;

@@ -178,10 +178,7 @@ namespace ScanView.Twain32
 
         [DllImport("kernel32.dll")]
         private static extern UIntPtr GlobalSize(IntPtr handle);
-        /// <summary>
-        /// Mirrors the TWAIN state; Finish uses these flags to tear down only what was opened, in
-        /// reverse order.
-        /// </summary>
+
         private readonly TwainRequest request;
         /// <summary>
         /// A Windows Forms timer ticks on the UI thread, so Finish never runs at the same time as a
@@ -199,6 +196,10 @@ namespace ScanView.Twain32
         private DsmEntryProc dsm;
         private IntPtr appIdentity;
         private IntPtr sourceIdentity;
+        /// <summary>
+        /// Mirrors the TWAIN state; Finish uses these flags to tear down only what was opened, in
+        /// reverse order.
+        /// </summary>
         private bool dsmOpen;
         private bool sourceOpen;
         private bool sourceEnabled;
@@ -586,7 +587,7 @@ namespace ScanView.Twain32
         private static uint ToFix32Bits(double value)
         {
             var fix = ToFix32(value);
-            return (uint)((ushort)fix.Whole | ((uint)fix.Frac << 16));
+            return (ushort)fix.Whole | ((uint)fix.Frac << 16);
         }
 
         /// <summary>
