@@ -478,11 +478,7 @@ Module BuildPanels
         Dim pana As Integer
         Dim panHeight As Single
         Dim panWidth As Single
-        Dim HeightScale As Single
-        Dim WidthScale As Single
 
-        HeightScale = MVCustomMon.panMonSetup.Height / 273
-        WidthScale = MVCustomMon.panMonSetup.Width / 445
         MonChanCount = 0
         MVCustomMon.butOK.Enabled = False
         'increased height from 192 to 265 (and changed that of 2nd panel to 245 accordingly before July 13 2021 which was 192 previously

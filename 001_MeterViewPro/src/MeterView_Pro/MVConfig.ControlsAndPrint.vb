@@ -340,7 +340,6 @@ Partial Public Class MVConfig
         'last page is printed.
 
         Dim printFont As New Font("Times New Roman", 12) 'Change to desired font for printer output
-        Dim LinesPerPage As Integer 'number of lines to be printed per page
         Dim PrintRect As RectangleF 'Rectangle into which printing is done
         Dim PrintAreaHeight As Integer 'Height of the page inside the margins
         Dim PrintAreaWidth As Integer 'Width of the page inside the margins
@@ -368,7 +367,6 @@ Partial Public Class MVConfig
             PrintAreaWidth = swap
         End If
 
-        LinesPerPage = CInt(PrintAreaHeight / printFont.Height)
         ' The page is laid out in points (72 an inch, from the page settings' hundredths of an
         ' inch): Mono's printing measures in the page unit but places text in points.
         e.Graphics.PageUnit = GraphicsUnit.Point

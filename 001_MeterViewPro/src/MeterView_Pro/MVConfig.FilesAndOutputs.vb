@@ -107,7 +107,6 @@ Retry:
     Private Sub SaveConfigurationToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveConfigurationToolStripMenuItem.Click
         Dim index As Integer
         Dim data_len As Integer
-        Dim ftemp_filename As String
 
         MVStartup.SaveFileDialog1.Title = "Save Meter Config File"
         MVStartup.SaveFileDialog1.InitialDirectory = Application.StartupPath & "\Meter Data"
@@ -118,7 +117,6 @@ Retry:
         MVStartup.SaveFileDialog1.FileName = ""
 
         If (MVStartup.SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK) Then
-            ftemp_filename = MVStartup.SaveFileDialog1.FileName
             FileOpen(2, MVStartup.SaveFileDialog1.FileName, OpenMode.Binary)
             ' This header value is written before the records. For example, MaxDataRegisters 100,
             ' ScaleDataRegisters 20, StartDataROnly 200 and EndDataROnly 210 give 100 + 20 + 10 =

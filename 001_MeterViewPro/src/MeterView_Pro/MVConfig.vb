@@ -175,11 +175,10 @@ Partial Public Class MVConfig         '(Main Config form)
     Private Sub ReadConfigFileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReadConfigFileToolStripMenuItem.Click
         Dim BytesUsed As Integer
         Dim MemReg As Integer
-        Dim i As Integer
         Dim j As Integer
-        Dim result As Boolean = True
+        Dim loadFailed As Boolean = True
         Dim LastSlashPos As Integer
-        Dim FileNamePos As String
+        Dim ShortFileName As String
         Dim e2 As Exception
         Dim e3 As Exception
         Dim EndIndex As Integer
@@ -201,9 +200,6 @@ Partial Public Class MVConfig         '(Main Config form)
                     ' is overwritten on each pass.
                     FileGet(2, ActiveData2(DummyIndex))
                     MemReg = ActiveData2(DummyIndex).Register
-                    If MemReg = 7671 Then
-                        i = MemReg
-                    End If
                     'recalculate array display
                     If ActiveData2(DummyIndex).ReadWrite <> READ_WRITE.RW_WRITEONLY Then
                         For j = 0 To TotalDataRegisters - 1
@@ -224,13 +220,12 @@ Partial Public Class MVConfig         '(Main Config form)
                     End If
                 Next BytesUsed
                 FileClose(2)
-                ' result = False means the load worked. It gates the screen rebuild below.
-                result = False
+                loadFailed = False
             Catch e2
                 ' A read past the end of the file counts as success. A file with fewer records
                 ' than its count still loads the records it has.
                 If InStr(e2.Message, "read beyond") <> 0 Then
-                    result = False
+                    loadFailed = False
                 Else
                     frmActStat.action_status("Config File Read Error", 0)
                     txtConfigStatus.Text = "Config File Read Error"
@@ -243,16 +238,16 @@ Partial Public Class MVConfig         '(Main Config form)
                 Catch e3
                 End Try
             End Try
-            If result = False Then
+            If loadFailed = False Then
                 ' LastFile is only updated after a good read, so the next dialog opens on the last
                 ' file that loaded.
                 MVStartupState.LastFile = MVStartup.OpenFileDialog1.FileName
-                FileNamePos = MVStartup.OpenFileDialog1.FileName
-                LastSlashPos = FileNamePos.LastIndexOf("\")
+                ShortFileName = MVStartup.OpenFileDialog1.FileName
+                LastSlashPos = ShortFileName.LastIndexOf("\")
                 ' Mid is 1-based and LastIndexOf is 0-based, so + 2 takes the text after the last
                 ' backslash. For example, "C:\a\b.MVP" gives LastIndexOf 4, and Mid from 6 gives
                 ' "b.MVP".
-                FileNamePos = Mid(FileNamePos, LastSlashPos + 2)
+                ShortFileName = Mid(ShortFileName, LastSlashPos + 2)
 
                 ' The rebuild runs only if the loaded data matches the selected meter type. A
                 ' mismatch leaves the data loaded but does not rebuild the panels.
@@ -262,9 +257,9 @@ Partial Public Class MVConfig         '(Main Config form)
                     build_panels()
                     init_cbo()
                     place_all()
-                    frmActStat.action_status("Meter data loaded from file - " & FileNamePos, 200)
+                    frmActStat.action_status("Meter data loaded from file - " & ShortFileName, 200)
                     txtConfigStatus.Text = "Meter data loaded from file"
-                    txtDataFileName.Text = "Data from file - " & FileNamePos
+                    txtDataFileName.Text = "Data from file - " & ShortFileName
                 Else
                     frmActStat.action_status("Error - Meter does not match selected meter type", 200)
                     txtConfigStatus.Text = "Error - Meter does not match selected meter type"

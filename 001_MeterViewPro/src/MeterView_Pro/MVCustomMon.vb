@@ -23,7 +23,6 @@ Public Class MVCustomMon
     Public Sub init_cust_mon(ByVal InitMode As Boolean)
         Dim i As Integer
         Dim j As Integer
-        Dim rval As Boolean
 
         ' Rows are rebuilt from scratch; without clearing, old controls would stay in the panel.
         panMonSetup_2.Controls.Clear()
@@ -39,7 +38,6 @@ Public Class MVCustomMon
                 ttpCustomMon.SetToolTip(txtMonColor(i), "Select display color" & CStr(i))
 
             Catch ex As Exception
-                rval = False
                 Continue For
             End Try
         Next i

@@ -25,7 +25,6 @@ Module MVMoveData
     ''' </summary>
     Public Sub excel_in()
         Dim ExcelFile As String
-        Dim CommentStr As String
         Dim MeasureStr As String
         Dim WrtString As String
         Dim WrkSheet As Excel.Worksheet
@@ -83,7 +82,6 @@ Module MVMoveData
         'Select the spreadsheet file
         '****************************
         MeterTypeStr = MeterTypeArray(MVStartup.cboMeterType.SelectedIndex).PrivLabelName
-        CommentStr = ""
         ' The filter lists only files named "*{label}.ext", matching the name excel_out proposes
         ' when saving.
         ExcelFile = "*{" & MeterTypeArray(MVStartup.cboMeterType.SelectedIndex).PrivLabelName & "}." & ExcelExtension
@@ -157,8 +155,7 @@ Module MVMoveData
                     Exit For
                 ElseIf WrtString = "DecPt=" Then
                     ' Column 3 holds the display decimal places and column 2 the float decimal
-                    ' places, as excel_out writes them. DPea and DPef name them the other way
-                    ' round in excel_out.
+                    ' places, as excel_out writes them.
                     MyRange = WrkSheet.Cells(StartReg, 3)               'Decimal Place before LeLo text
                     DPea = MyRange.Value
                     MyRange = WrkSheet.Cells(StartReg, 2)               'Decimal Place after LeLo text
@@ -209,7 +206,7 @@ Module MVMoveData
                     MaxScaleArray = MAX_SCALECNT - 24
                 End If
                 ' NoControlFix stays True only while the grid and data entries are refilled. It is
-                ' cleared at 240 on every path that does not raise.
+                ' cleared after the rows on every path that does not raise.
                 NoControlFix = True
 
                 'Clear the data grid to refill for this PV
@@ -226,7 +223,7 @@ Module MVMoveData
                     WrtString = MyRange.Value
                     MyRange = WrkSheet.Cells(StartReg, 3)
                     MeasureStr = MyRange.Value
-                    ' Column C goes to the base entry and to grid cell 1. Column B (221) goes to
+                    ' Column C goes to the base entry and to grid cell 1. Column B goes to
                     ' the entry MaxScaleArray further on and to grid cell 0. excel_out writes them
                     ' back in that order. With FeetInchForm 0, a value with a comma is taken as
                     ' feet and inches and converted to a decimal first.
@@ -254,7 +251,7 @@ Module MVMoveData
 
                         MeasureStr = convert_decimal_to_feet(MeasureStr, ColIdx + RowCount)
                         ' Marks that a feet/inch conversion happened, which leaves this channel's
-                        ' decimal-place boxes unchanged at 242.
+                        ' decimal-place boxes unchanged after the rows.
                         UpInputString = True
                     End If
 
@@ -331,8 +328,8 @@ EndRead:
         Dim ExcelExtension As String
         Dim ExcelVer As String
         Dim ExcelFile As String
-        Dim DPea As Byte
         Dim DPef As Byte
+        Dim DPea As Byte
         Dim RowIndex As Integer
         Dim mIndex As Integer
         Dim PVRow As Integer
@@ -432,25 +429,22 @@ EndRead:
             Dim DispForm As Integer
             If TrueScaleCount < MAXPVCHAN Then
                 DispForm = get_data_array_index("PV DispDP")
-                ' Here the display DP goes to DPef and the float DP to DPea, the reverse of the
-                ' names in excel_in. The sheet still carries float DP in column 2 and display DP
-                ' in column 3, which is how excel_in reads them back.
-                DPef = ActiveData2(DispForm + TrueScaleCount).StrValue 'The data item
+                DPea = ActiveData2(DispForm + TrueScaleCount).StrValue 'The data item
             Else
                 DispForm = get_data_array_index("Math DispDP")
-                DPef = ActiveData2(DispForm + TrueScaleCount - MAXPVCHAN).StrValue 'The data item
+                DPea = ActiveData2(DispForm + TrueScaleCount - MAXPVCHAN).StrValue 'The data item
             End If
             If TrueScaleCount < MAXPVCHAN Then
                 DispForm = get_data_array_index("PV FloatDP")
-                DPea = ActiveData2(DispForm + TrueScaleCount).StrValue
+                DPef = ActiveData2(DispForm + TrueScaleCount).StrValue
             Else
                 DispForm = get_data_array_index("Math FloatDP")
-                DPea = ActiveData2(DispForm + TrueScaleCount - MAXPVCHAN).StrValue
+                DPef = ActiveData2(DispForm + TrueScaleCount - MAXPVCHAN).StrValue
             End If
 
             WrkSheet.Cells(RowIndex, 1) = "DecPt="
-            WrkSheet.Cells(RowIndex, 2) = DPea
-            WrkSheet.Cells(RowIndex, 3) = DPef
+            WrkSheet.Cells(RowIndex, 2) = DPef
+            WrkSheet.Cells(RowIndex, 3) = DPea
             RowIndex += 1
 
             WrkSheet.Cells(RowIndex, 1) = "Point"
@@ -565,7 +559,6 @@ EndWrite:
         Dim ScanDataReady As Boolean
         Dim LineStr As String
         Dim i As Integer
-        Dim DataFrame As Integer
         Dim LineLength As Integer
         Dim RegLabel As String
         Dim relays As Integer
@@ -589,15 +582,13 @@ EndWrite:
             DataStr = PrintList(i)
             If PrintList(i) = "" Then
                 Continue For
-            ElseIf PrintList(i) = "BypassValue" Then
-                DataFrame = GFrame
             End If
 
             'Found the index into the data array by name
             '*******************************************
             Data = get_data_array_index(PrintList(i))
             ' A failed lookup returns -1 and leaves GFrame at the previous entry's frame. The Data
-            ' > 0 test at 571 is what keeps such entries out.
+            ' > 0 test below is what keeps such entries out.
             If (Data <> -1) Then
                 GFrame = get_data_frame_from_array_index(Data)
             End If
@@ -608,7 +599,8 @@ EndWrite:
                 relays = 0
             ElseIf PrintList(i).Contains("KEY_PV") Then
                 ' relays records the current section. 5, 6 and 7 are analog output channels 1 to
-                ' 3, whose entries are dropped at 578 when Meter_Options(METER_OP_AOUT), (8) or (16) is off.
+                ' 3, whose entries are dropped below when METER_OP_AOUT, METER_OP_AOUT_CH2 or
+                ' METER_OP_AOUT_CH3 is off.
                 ' The other values are not tested in this method.
                 relays = 1
                 FirstOpen = False
@@ -672,10 +664,6 @@ EndWrite:
                 ' An entry prints only if its index is inside the register range, its PrintGroup
                 ' shares a bit with MeterTypeMask and its RegMap shares a bit with RegMapRev.
                 If Data > 0 And Data < TotalDataRegisters And (MeterTypeMask And ActiveTemplate2(GFrame).PrintGroup) <> 0 And (RegMapRev And ActiveTemplate2(GFrame).RegMap) <> 0 Then
-                    If PrintList(i) = "TotalConvFactor" Then
-                        DataFrame = GFrame
-                    End If
-
                     ' Branches below set Skip when there is nothing to show.
                     Skip = False
                     If (relays = 5) And Not (Meter_Options(METER_OP_AOUT)) Then

@@ -361,8 +361,6 @@ Public Class MVStartup
         Dim locStr As String
         Dim locInx As Integer
         Dim retType As CHK_MTYPE
-        Dim cStatus As Short
-        Dim cError As Short
 
         retType = CHK_MTYPE.METER_OK
 
@@ -380,8 +378,6 @@ Public Class MVStartup
                 ' Keeps the form and its timer ticks running while the request is pending.
                 System.Windows.Forms.Application.DoEvents()
             Loop
-            cStatus = CType(SerialSupport.SendStatus, Short)
-            cError = SerialSupport.CommError
             If (SerialSupport.SendStatus = SerialSupport.SEND_STATUS.SS_IDLE) And _
             (SerialSupport.SendStatus <> SerialSupport.SEND_STATUS.SS_COMM_ERROR) Then
                 Exit Do
@@ -719,9 +715,6 @@ Public Class MVStartup
         Dim fontData() As Byte
         Dim fontMemPointer As IntPtr
         Dim numFonts As Integer
-        Dim namespaceName As String
-
-        namespaceName = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name.ToString
 
         ' Get font resource, install TTF if necessary
         GetFont = New PrivateFontCollection

@@ -11,7 +11,6 @@ Partial Module MVUtilities
         ' frame boundary and at the totals, so the order of the calls below decides which block
         ' each record falls in.
         Dim LocalIndex As Integer = 0
-        Dim frameRegisters As Integer = 0
 
         ' DataArrayIndex restarts at zero on each call, so the block sizes derived from it below
         ' are measured from the first record. Every block count is a difference of this counter,

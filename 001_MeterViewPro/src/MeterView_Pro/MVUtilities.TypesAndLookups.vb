@@ -264,16 +264,12 @@ Partial Module MVUtilities
     ''' </summary>
     Public Sub write_com_log_string(ByRef errMess As String, ByRef Type As String) 'Open stream to our new log file
 
-        Dim logstr As String = ""
         Dim FName As String
 
         If Not CommLogFlag Then Exit Sub
 
         FName = Format(Now.Date, "MMddyy")
         FName = Application.StartupPath & "\DbgCommLog " & FName & ".txt"
-        If Not (System.IO.File.Exists(FName) = True) Then
-            logstr = ""
-        End If
         CommLogStream = New System.IO.StreamWriter(FName, True)
         FName = CStr(dbgTickCount) + " " + CStr(dbgRecCount) + " " + Type + "  -- " + errMess
         CommLogStream.WriteLine(FName)

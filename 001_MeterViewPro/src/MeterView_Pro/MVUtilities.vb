@@ -297,7 +297,6 @@ Partial Module MVUtilities
 
     Public Function get_info_entry(ByRef MTtitle As String, ByRef retnString As String, Optional startRecord As Integer = 0) As Integer
         Dim TitleLen As Short
-        Dim stringLen As Short
         Dim idx As Short
 
         get_info_entry = 0
@@ -312,7 +311,6 @@ Partial Module MVUtilities
                 ' as a substring. A line with no colon gives an empty prefix and never matches a
                 ' non-empty title.
                 If (InStr(Left(MVinfo(idx), TitleLen), MTtitle)) Then
-                    stringLen = Len(MVinfo(idx))
                     retnString = Mid(MVinfo(idx), TitleLen + 1)
                     get_info_entry = idx
                     Exit For

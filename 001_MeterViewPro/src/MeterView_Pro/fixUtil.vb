@@ -1376,15 +1376,11 @@ Module fixUtil
     ''' convert_decimal_to_feet instead.
     ''' </summary>
     Public Function fix_DP_from_data(ByVal dataIndex As Integer) As String
-        Dim templateIndex As Integer
         Dim dpValue As Byte
         Dim fType As Boolean
         Dim aValue As Single
         Dim sheetStr As String
 
-        If (dataIndex = get_data_array_index("AoutDisplay_1")) Then
-            templateIndex = dataIndex
-        End If
         dpValue = get_DP_value(dataIndex)
         ' StrValue must be numeric, or the conversion to Single throws.
         aValue = ActiveData2(dataIndex).StrValue
