@@ -548,15 +548,14 @@ Public Class SerialSupport
                             MeterOption = 0
                             ' Only bits 0 to 4 are carried into MeterOption; higher bits are
                             ' dropped.
-                            If TempVar16 And 1 Then MeterOption = MeterOption Or 1
-                            If TempVar16 And 2 Then MeterOption = MeterOption Or 2
-                            If TempVar16 And 4 Then MeterOption = MeterOption Or 4
-                            If TempVar16 And 8 Then MeterOption = MeterOption Or 8
-                            If TempVar16 And 16 Then MeterOption = MeterOption Or 16
+                            If TempVar16 And METER_OP_AOUT Then MeterOption = MeterOption Or METER_OP_AOUT
+                            If TempVar16 And METER_OP_F4 Then MeterOption = MeterOption Or METER_OP_F4
+                            If TempVar16 And METER_OP_GTNONRST Then MeterOption = MeterOption Or METER_OP_GTNONRST
+                            If TempVar16 And METER_OP_AOUT_CH2 Then MeterOption = MeterOption Or METER_OP_AOUT_CH2
+                            If TempVar16 And METER_OP_AOUT_CH3 Then MeterOption = MeterOption Or METER_OP_AOUT_CH3
                         ElseIf DataItemOffset = get_data_array_index("MeterModelRes") Then
-                            ' Integer division by SER_BUF_SIZE (256) takes the high byte: 0x0A03
-                            ' gives 10. Changing SER_BUF_SIZE changes this result.
-                            RegMapRev = get_reg_map_ID(TempVar16 \ SER_BUF_SIZE)
+                            ' Integer division by 256 takes the high byte: 0x0A03 gives 10.
+                            RegMapRev = get_reg_map_ID(TempVar16 \ 256)
                         ElseIf DataItemOffset = get_data_array_index("IntFmwrRev_1") Then
                             IntSfwrRev = TempVar16
                         End If
