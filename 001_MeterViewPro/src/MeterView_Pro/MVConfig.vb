@@ -304,7 +304,7 @@ Partial Public Class MVConfig         '(Main Config form)
             Do Until GPDelay = 0
                 Application.DoEvents()
             Loop
-            start_GPDelay(350)
+            start_GPDelay(WF_METER_RESET_DONE)
         End If
         'First check meter type
         MType = MVStartup.verify_meter_type()

@@ -41,14 +41,6 @@ Partial Module MVUtilities
         Dim i As Integer
         Dim start_reg As Integer
 
-        If Name = "CustomUnits Disp" Then
-            i = MATH_FUNC_2
-        End If
-
-        If Register = 7671 Then
-            i = Register
-        End If
-
         ReDim Preserve ActiveTemplate2(index + 1)
 
         With ActiveTemplate2(index)
